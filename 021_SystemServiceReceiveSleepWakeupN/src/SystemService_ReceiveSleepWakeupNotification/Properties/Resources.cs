@@ -1,0 +1,37 @@
+namespace SystemService_ReceiveSleepWakeupNotification.Properties {    
+    
+    
+    internal class Resources {
+        
+        private static global::System.Resources.ResourceManager _resMgr;
+        
+        private static global::System.Globalization.CultureInfo _resCulture;
+        
+        internal Resources() {
+        }
+        
+        [global::System.ComponentModel.EditorBrowsableAttribute(global::System.ComponentModel.EditorBrowsableState.Advanced)]
+        public static global::System.Resources.ResourceManager ResourceManager {
+            get {
+                // Created on first use and then cached; the name must match the embedded
+                // resource's full name, namespace included.
+                if (object.ReferenceEquals(_resMgr, null)) {
+                    global::System.Resources.ResourceManager temp = new global::System.Resources.ResourceManager("SystemService_ReceiveSleepWakeupNotification.Properties.Resources", typeof(Resources).Assembly);
+                    _resMgr = temp;
+                }
+                return _resMgr;
+            }
+        }
+        
+        [global::System.ComponentModel.EditorBrowsableAttribute(global::System.ComponentModel.EditorBrowsableState.Advanced)]
+        public static global::System.Globalization.CultureInfo Culture {
+            get {
+                // Null means lookups use the current UI culture.
+                return _resCulture;
+            }
+            set {
+                _resCulture = value;
+            }
+        }
+    }
+}
