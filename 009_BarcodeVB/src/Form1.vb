@@ -194,9 +194,9 @@ Partial Public Class Form1
         Debug.WriteLine(">>> barcodeCallbackProc Start")
 
         ' VB array bounds are inclusive, so this holds 4097 bytes (indexes 0 to 4096). The hex
-        ' loop reads indexes 1 through count, so count must stay at or below 4096.
+        ' loop reads indexes 0 through count - 1.
         Dim bytes(4096) As Byte
-        Dim i As Integer = 1
+        Dim i As Integer = 0
         Dim count As Integer = 0
 
         ' The API fills these buffers in place, so they are pre-sized and padded with Chr(0). The
@@ -212,8 +212,8 @@ Partial Public Class Form1
         If (chkRaw.Checked) Then
             Dim ret = barcode.GetBarcodeRawData(bytes, count, lvType, lvTypeName)
             lvData = String.Empty
-            i = 1
-            While (i <= count)
+            i = 0
+            While (i < count)
                 ' Each byte becomes two uppercase hex digits. For example, with count = 3 and
                 ' bytes &H41, &H0A, &HFF, the result is "410AFF".
                 lvData += String.Format("{0:X2}", bytes(i))
