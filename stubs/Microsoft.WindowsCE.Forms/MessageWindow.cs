@@ -1,0 +1,77 @@
+// Stand-in for the Compact Framework's MessageWindow (Microsoft.WindowsCE.Forms), written from its
+// callers in this repository: a window that only receives messages. A message posted or sent to
+// its Hwnd is delivered to WndProc on the thread that created the window.
+using System;
+using System.Collections.Generic;
+using System.Threading;
+using System.Windows.Forms;
+
+namespace Microsoft.WindowsCE.Forms
+{
+    public class MessageWindow : IDisposable
+    {
+        static readonly Dictionary<IntPtr, MessageWindow> windows = new Dictionary<IntPtr, MessageWindow>();
+        static int lastHandle = 0x10000;
+
+        readonly IntPtr hwnd;
+        readonly SynchronizationContext context;
+
+        public MessageWindow()
+        {
+            context = SynchronizationContext.Current;
+            hwnd = new IntPtr(Interlocked.Increment(ref lastHandle));
+            lock (windows) windows[hwnd] = this;
+        }
+
+        public IntPtr Hwnd
+        {
+            get { return hwnd; }
+        }
+
+        protected virtual void WndProc(ref Message m)
+        {
+        }
+
+        void Deliver(Message m)
+        {
+            WndProc(ref m);
+        }
+
+        static MessageWindow Find(IntPtr hWnd)
+        {
+            MessageWindow window;
+            lock (windows) windows.TryGetValue(hWnd, out window);
+            return window;
+        }
+
+        /// <summary>Queues the message for the window's thread and returns at once.</summary>
+        public static void PostMessage(ref Message m)
+        {
+            MessageWindow window = Find(m.HWnd);
+            if (window == null) return;
+            Message copy = m;
+            if (window.context != null)
+                window.context.Post(delegate { if (Find(copy.HWnd) == window) window.Deliver(copy); }, null);
+            else
+                ThreadPool.QueueUserWorkItem(delegate { if (Find(copy.HWnd) == window) window.Deliver(copy); });
+        }
+
+        /// <summary>Delivers the message on the window's thread and waits for it.</summary>
+        public static void SendMessage(ref Message m)
+        {
+            MessageWindow window = Find(m.HWnd);
+            if (window == null) return;
+            Message[] box = { m };
+            if (window.context != null && SynchronizationContext.Current != window.context)
+                window.context.Send(delegate { window.WndProc(ref box[0]); }, null);
+            else
+                window.WndProc(ref box[0]);
+            m.Result = box[0].Result;
+        }
+
+        public void Dispose()
+        {
+            lock (windows) windows.Remove(hwnd);
+        }
+    }
+}
