@@ -375,9 +375,7 @@ namespace RF900Demo
             if (cbData.CallbackType == RFID_CALLBACK_TYPE.RFID_CALLBACK_TYPE_INVENTORY)
             {
                 qTags.Enqueue(myResult);
-                // The label shows the count before the increment, so after the first event it
-                // reads 0 and lags one behind nNumberOfEvents.
-                DisplayNumberOfEvents(nNumberOfEvents++);
+                DisplayNumberOfEvents(++nNumberOfEvents);
 
                 // areStartDeque is null once dequeProc has consumed the first signal, so only the
                 // first event of a run wakes the worker; later events are picked up by its polling
@@ -507,9 +505,7 @@ namespace RF900Demo
                         if (!htTags.Contains(rtnEpcData))
                         {
                             tagInfo = new TagInfo();
-                            // The index is the insertion order, and it matches the ListView row
-                            // only while rows are in insertion order; a column sort reorders the
-                            // rows but keeps these indexes.
+                            // The index is the ListView row; a column sort renumbers it.
                             tagInfo.index = htTags.Count;
                             tagInfo.count = 1;
                             htTags.Add(rtnEpcData, tagInfo);
@@ -710,6 +706,11 @@ namespace RF900Demo
         /// </summary>
         private void frmMain_Closing(object sender, System.ComponentModel.CancelEventArgs e)
         {
+            // Exit has already asked and released the reader; Application.Exit closes the form.
+            if (rfid880api == null)
+            {
+                return;
+            }
             if (DoInventory == true)
             {
                 StopOperation();
@@ -968,6 +969,8 @@ namespace RF900Demo
                     string key = strVits[i];
                     ListViewItem lvItem = new ListViewItem(key);
                     TagInfo ti = (TagInfo)htTags[key];
+                    ti.index = i;
+                    htTags[key] = ti;
                     lvItem.SubItems.Add(Convert.ToString(ti.count.ToString()));
                     listView1.Items.Add(lvItem);
                 }
