@@ -109,7 +109,6 @@ namespace NRfidApi
         public HOPPING_MODE HoppingMode
         {
             get { return Named<HOPPING_MODE>("HoppingMode"); }
-            set { SetSetting("HoppingMode", value); }
         }
 
         public uint MaxPwr
