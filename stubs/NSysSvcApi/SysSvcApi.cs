@@ -1,8 +1,11 @@
 // Stand-in for the device's system service API (NSysSvcApi), written from its callers in this
-// repository. The modules the unit has come from modules.txt in the device data folder.
+// repository. The modules the unit has come from modules.txt in the device data folder, its
+// settings from settings.txt, and power-button presses from power-button.txt.
 using System;
+using System.Collections.Generic;
 using System.Diagnostics;
 using System.Reflection;
+using System.Threading;
 using DeviceStandIn;
 
 namespace NSysSvcApi
@@ -59,10 +62,190 @@ namespace NSysSvcApi
         public HW_TYPE_WLAN WLAN;
     }
 
+    public enum KBD_STATUS
+    {
+        KEY_LOWER_CASE = 0,
+        LCASE = 0,
+        KEY_NUMERIC = 1,
+        NUMERIC = 1,
+        KEY_UPPER_CASE = 2,
+        UCASE = 2,
+    }
+
     public class SysSvcApi : IDisposable
     {
+        public delegate void SleepWakeupNotifyCALLBACK(bool enterSleep);
+
+        /// <summary>The settings of each data folder's unit, read once from settings.txt.</summary>
+        static readonly Dictionary<string, Dictionary<string, string>> units = new Dictionary<string, Dictionary<string, string>>();
+        /// <summary>The service objects that have sleep/wake notifications on.</summary>
+        static readonly List<SysSvcApi> notified = new List<SysSvcApi>();
+
+        SleepWakeupNotifyCALLBACK notify = null;
+        SynchronizationContext notifyContext = null;
+        readonly List<Timer> presses = new List<Timer>();
+
         public SysSvcApi()
         {
+        }
+
+        static Dictionary<string, string> Settings
+        {
+            get
+            {
+                lock (units)
+                {
+                    Dictionary<string, string> settings;
+                    if (!units.TryGetValue(DeviceData.Folder, out settings))
+                    {
+                        settings = new Dictionary<string, string>();
+                        foreach (string line in DeviceData.Lines("settings.txt"))
+                        {
+                            int eq = line.IndexOf('=');
+                            if (eq > 0) settings[line.Substring(0, eq).Trim()] = line.Substring(eq + 1).Trim();
+                        }
+                        units[DeviceData.Folder] = settings;
+                    }
+                    return settings;
+                }
+            }
+        }
+
+        /// <summary>Reads a setting; a setting the unit does not list fails.</summary>
+        static SYSSVC_RESULT Read<T>(string name, ref T value)
+        {
+            string text;
+            lock (units) if (!Settings.TryGetValue(name, out text)) return SYSSVC_RESULT.SYSSVC_ERROR;
+            value = typeof(T).IsEnum ? (T)Enum.Parse(typeof(T), text) : (T)Convert.ChangeType(text, typeof(T));
+            return SYSSVC_RESULT.SUCCESS;
+        }
+
+        /// <summary>Writes a setting the unit lists, for the life of the process.</summary>
+        static SYSSVC_RESULT Write(string name, object value)
+        {
+            lock (units)
+            {
+                if (!Settings.ContainsKey(name)) return SYSSVC_RESULT.SYSSVC_ERROR;
+                Settings[name] = value.ToString();
+            }
+            Trace.WriteLine(name + " " + value);
+            return SYSSVC_RESULT.SUCCESS;
+        }
+
+        public string DeviceID
+        {
+            get { string id = ""; Read("DeviceID", ref id); return id; }
+        }
+
+        public SYSSVC_RESULT GetWirelessDevicesPowerState(int device, ref int state)
+        {
+            return Read("Wireless" + device, ref state);
+        }
+
+        public SYSSVC_RESULT SetWirelessDevicesPowerState(int device, int state)
+        {
+            return Write("Wireless" + device, state);
+        }
+
+        public SYSSVC_RESULT GetKBDStatus(ref KBD_STATUS status)
+        {
+            return Read("KBD", ref status);
+        }
+
+        public SYSSVC_RESULT SetKBDStatus(KBD_STATUS status)
+        {
+            return Write("KBD", status);
+        }
+
+        // The power source: 0 on battery, 1 on external power.
+        public SYSSVC_RESULT SuspendReadTimeoutValue(byte mode, ref ushort seconds)
+        {
+            return Read("Suspend" + mode, ref seconds);
+        }
+
+        public SYSSVC_RESULT SuspendWriteTimeoutValue(byte mode, ushort seconds)
+        {
+            return Write("Suspend" + mode, seconds);
+        }
+
+        public SYSSVC_RESULT BacklightReadTimeoutValue(byte mode, ref ushort seconds)
+        {
+            return Read("Backlight" + mode, ref seconds);
+        }
+
+        public SYSSVC_RESULT BacklightWriteTimeoutValue(byte mode, ushort seconds)
+        {
+            return Write("Backlight" + mode, seconds);
+        }
+
+        public SYSSVC_RESULT BacklightReadBrightness(byte mode, ref ushort brightness)
+        {
+            return Read("Brightness" + mode, ref brightness);
+        }
+
+        public SYSSVC_RESULT BacklightWriteBrightness(byte mode, ushort brightness)
+        {
+            return Write("Brightness" + mode, brightness);
+        }
+
+        public SYSSVC_RESULT EnableFlashLight(bool enable)
+        {
+            Trace.WriteLine("EnableFlashLight " + enable);
+            return SYSSVC_RESULT.SUCCESS;
+        }
+
+        public SYSSVC_RESULT SoftReset()
+        {
+            Trace.WriteLine("SoftReset");
+            return SYSSVC_RESULT.SUCCESS;
+        }
+
+        /// <summary>The unit suspends and wakes again: every program with notifications on gets
+        /// the sleep and then the wake notification.</summary>
+        public SYSSVC_RESULT EnterSuspendState()
+        {
+            Trace.WriteLine("EnterSuspendState");
+            List<SysSvcApi> all;
+            lock (notified) all = new List<SysSvcApi>(notified);
+            foreach (SysSvcApi service in all) service.Suspend();
+            return SYSSVC_RESULT.SUCCESS;
+        }
+
+        /// <summary>Turns notifications on; each line of power-button.txt is a press of the power
+        /// button that many milliseconds later, which suspends and wakes the unit.</summary>
+        public SYSSVC_RESULT SleepWakeupNotificationSet(SleepWakeupNotifyCALLBACK proc)
+        {
+            SleepWakeupNotificationReset();
+            notify = proc;
+            notifyContext = SynchronizationContext.Current;
+            lock (notified) notified.Add(this);
+            foreach (string line in DeviceData.Lines("power-button.txt"))
+                presses.Add(new Timer(delegate { Suspend(); }, null, int.Parse(line), Timeout.Infinite));
+            return SYSSVC_RESULT.SUCCESS;
+        }
+
+        public SYSSVC_RESULT SleepWakeupNotificationReset()
+        {
+            lock (notified) notified.Remove(this);
+            foreach (Timer press in presses) press.Dispose();
+            presses.Clear();
+            notify = null;
+            return SYSSVC_RESULT.SUCCESS;
+        }
+
+        /// <summary>Raises sleep, then wake, on the thread that turned notifications on.</summary>
+        void Suspend()
+        {
+            SleepWakeupNotifyCALLBACK proc = notify;
+            if (proc == null) return;
+            SendOrPostCallback raise = delegate(object enterSleep) { if (notify == proc) proc((bool)enterSleep); };
+            if (notifyContext != null)
+            {
+                notifyContext.Post(raise, true);
+                notifyContext.Post(raise, false);
+            }
+            else
+                ThreadPool.QueueUserWorkItem(delegate { raise(true); raise(false); });
         }
 
         /// <summary>Each line of modules.txt, Field=Member (or a number), sets one field.</summary>
@@ -89,6 +272,7 @@ namespace NSysSvcApi
 
         public void Dispose()
         {
+            SleepWakeupNotificationReset();
         }
     }
 }

@@ -88,11 +88,11 @@ Namespace SystemService_VB
 				Return
 			End If
 			Select Case keypadStatus
-				Case KBD_STATUS.UCASE
+				Case KBD_STATUS.LCASE
 					cbxKeypadStatus.SelectedIndex = 0
 				Case KBD_STATUS.NUMERIC
 					cbxKeypadStatus.SelectedIndex = 1
-				Case KBD_STATUS.LCASE
+				Case KBD_STATUS.UCASE
 					cbxKeypadStatus.SelectedIndex = 2
 			End Select
 		End Sub
@@ -244,11 +244,11 @@ Namespace SystemService_VB
 
 			Select Case cbxKeypadStatus.SelectedIndex
 				Case 0
-					keypadStatus = KBD_STATUS.UCASE
+					keypadStatus = KBD_STATUS.LCASE
 				Case 1
 					keypadStatus = KBD_STATUS.NUMERIC
 				Case 2
-					keypadStatus = KBD_STATUS.LCASE
+					keypadStatus = KBD_STATUS.UCASE
 			End Select
 
 			result = sysService.SetKBDStatus(keypadStatus)
