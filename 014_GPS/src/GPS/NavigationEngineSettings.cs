@@ -122,7 +122,7 @@ namespace GPS
 
 
           // Validate length and payload
-          DataLen = buff[5] << 5 | buff[4];
+          DataLen = buff[5] << 8 | buff[4];
           // The total length must equal the payload plus 8 framing bytes (6 header bytes and 2
           // checksum bytes).
           if (DataLen + 8 != len)
