@@ -36,7 +36,23 @@ namespace NSysSvcApi
     public enum HW_TYPE_FINGERPRINT { NONE = 0, NO = 0, HW_TYPE_NONE = 0 }
     public enum HW_TYPE_GPS { NONE = 0, NO = 0 }
     public enum HW_TYPE_HF { NONE = 0, NO = 0, HW_TYPE_HF_NOT_EXIST = 0 }
-    public enum HW_TYPE_MODEM { NONE = 0, NO = 0, MODEM_NONE = 0, MODEM_TYPE_NONE = 0 }
+    /// <summary>016's names (MODEM_TYPE_...) and 017's share a value where both parts set up the
+    /// same RAS device and number for them.</summary>
+    public enum HW_TYPE_MODEM
+    {
+        NONE = 0, NO = 0, MODEM_NONE = 0, MODEM_TYPE_NONE = 0,
+        MODEM_TYPE_CDMA = 1,
+        MODEM_TYPE_EVDO = 2, MODEM_CDMA_EVDO_QUALCOMM = 2,
+        MODEM_TYPE_HYPERS_DPC = 3, MODEM_CDMA_EVDO_SAMSUNG = 3,
+        MODEM_TYPE_HSDPA_QUALCOM_LTE_QSC6340 = 4, MODEM_UMTS_HSDPA_WSHDA_PHH = 4,
+        MODEM_TYPE_HSDPA_QUALCOM_GOBI = 5, MODEM_CDMA_EVDO_GOBI_PHH = 5,
+        MODEM_TYPE_HSDPA_QUALCOM_LTE_MDM9x25 = 6, MODEM_CDMA_EVDO_SIERRA_WIRELESS = 6,
+        MODEM_TYPE_HSDPA_QUALCOM_LTE_SPYDER = 7, MODEM_GSM_CDMA_WSHDA_PHH = 7,
+        MODEM_TYPE_LTE_SQN3330 = 8, MODEM_GOBI2K_THROUGHPUT = 8,
+        MODEM_TYPE_HSDPA_HuaWei_EM820U = 9,
+        MODEM_TYPE_LTE_QUALCOM_MDM9x25 = 10,
+        MODEM_TYPE_MAX = 11,
+    }
     public enum HW_TYPE_MSR { NONE = 0, NO = 0 }
     public enum HW_TYPE_PRINTER { NONE = 0, NO = 0 }
     public enum HW_TYPE_SMARTCARD { NONE = 0, NO = 0, NO_TYPE = 0 }
@@ -61,8 +77,25 @@ namespace NSysSvcApi
 
     public class SysSvcApi : IDisposable
     {
+        public delegate void SleepWakeupNotifyCALLBACK(bool enterSleep);
+
+        SleepWakeupNotifyCALLBACK sleepWakeup = null;
+
         public SysSvcApi()
         {
+        }
+
+        /// <summary>Registers the program for the sleep and wake notifications.</summary>
+        public SYSSVC_RESULT SleepWakeupNotificationSet(SleepWakeupNotifyCALLBACK callback)
+        {
+            sleepWakeup = callback;
+            return SYSSVC_RESULT.SUCCESS;
+        }
+
+        public SYSSVC_RESULT SleepWakeupNotificationReset()
+        {
+            sleepWakeup = null;
+            return SYSSVC_RESULT.SUCCESS;
         }
 
         /// <summary>Each line of modules.txt, Field=Member (or a number), sets one field.</summary>
