@@ -738,11 +738,9 @@ namespace Modem
 
             EnableControls(false);
 
-            DoRasDial();
-
-            // In asynchronous mode the controls stay off until the RAS message handler sees
-            // Connected or Disconnected.
-            if (isSynchronously == true)
+            // In asynchronous mode a started dial keeps the controls off until the RAS message
+            // handler sees Connected or Disconnected; a dial that failed to start sends no message.
+            if (DoRasDial() == false || isSynchronously == true)
                 EnableControls(true);
         }
 
@@ -961,7 +959,7 @@ namespace Modem
 						if (this.modem.SimQueryAuthStatus() == MODEM_SIM_PIN_AUTH_STATUS.PIN_STATUS_READY)
 							AddString("Ready");
 						else
-							AddString("SimEnterPin failed");
+							AddString("SimEnterPuk failed");
 					}
 					break;
 				case MODEM_SIM_PIN_AUTH_STATUS.PIN_STATUS_SIMNOTINSERTED:

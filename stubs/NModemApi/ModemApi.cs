@@ -1,9 +1,8 @@
 // Stand-in for the device's modem API (NModemApi), written from its callers in this repository
 // (016's DeviceManager and fmMain, 017's Form1, each with its own spellings). The unit has one
-// modem: its power and port state live for the process. The SIM (inserted, PIN, PUK, tries left),
-// the network registration and the signal come from modem.txt in the device data folder, read
-// when a context is allocated. Power-up and power-down complete later, through the callback, on
-// the thread that set it.
+// modem. Its power at start, the SIM (inserted, PIN, PUK, tries left), the network registration
+// and the signal come from modem.txt in the device data folder, read when a context is allocated.
+// Power-up and power-down complete later, through the callback, on the thread that set it.
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;
@@ -91,10 +90,13 @@ namespace NModemApi
         MODEMCALLBACK callback = null;
         SynchronizationContext context = null;
 
-        /// <summary>Reads the SIM from modem.txt: Sim, Pin (none: no PIN lock), Puk, PinTries.</summary>
+        /// <summary>Reads the modem from modem.txt: Power (on: already powered), Sim, Pin (none: no
+        /// PIN lock), Puk, PinTries.</summary>
         public MODEM_RESULT AllocContext()
         {
             Dictionary<string, string> data = Data();
+            powered = Value(data, "Power", "off") == "on";
+            opened = false;
             simInserted = Value(data, "Sim", "none") == "inserted";
             pin = Value(data, "Pin", "");
             puk = Value(data, "Puk", "");
