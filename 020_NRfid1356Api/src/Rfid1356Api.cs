@@ -27,6 +27,8 @@ namespace NRfid1356Api
         HF_RESULT_NOT_OPEND = 5,
         HF_RESULT_FAILURE = 6,//API执行失败
         HF_RESULT_INVALID_DEVICE = 7,//设备无效
+        RESULT_SUCCESS = HF_RESULT_SUCCESS,
+        RESULT_FAIL = HF_RESULT_FAILURE,
     }
 
 

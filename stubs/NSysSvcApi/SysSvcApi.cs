@@ -35,7 +35,7 @@ namespace NSysSvcApi
     public enum HW_TYPE_CAM { NONE = 0, NO = 0, HW_TYPE_CAM_NOCAM = 0 }
     public enum HW_TYPE_FINGERPRINT { NONE = 0, NO = 0, HW_TYPE_NONE = 0 }
     public enum HW_TYPE_GPS { NONE = 0, NO = 0 }
-    public enum HW_TYPE_HF { NONE = 0, NO = 0, HW_TYPE_HF_NOT_EXIST = 0 }
+    public enum HW_TYPE_HF { NONE = 0, NO = 0, HW_TYPE_HF_NOT_EXIST = 0, HW_TYPE_HF_EXIST = 1 }
     public enum HW_TYPE_MODEM { NONE = 0, NO = 0, MODEM_NONE = 0, MODEM_TYPE_NONE = 0 }
     public enum HW_TYPE_MSR { NONE = 0, NO = 0 }
     public enum HW_TYPE_PRINTER { NONE = 0, NO = 0 }
