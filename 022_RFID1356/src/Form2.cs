@@ -256,17 +256,17 @@ namespace RFID_1356
             this.tbxDsfid.TabIndex = 12;
 
             this.btnWriteDsfid.Font = new System.Drawing.Font("Tahoma", 8F, ((System.Drawing.FontStyle)(System.Drawing.FontStyle.Regular)));
-            this.btnWriteDsfid.Location = new System.Drawing.Point(124, 208);
+            this.btnWriteDsfid.Location = new System.Drawing.Point(70, 208);
             this.btnWriteDsfid.Name = "btnWriteDsfid";
-            this.btnWriteDsfid.Size = new System.Drawing.Size(55, 23);
+            this.btnWriteDsfid.Size = new System.Drawing.Size(80, 23);
             this.btnWriteDsfid.TabIndex = 13;
             this.btnWriteDsfid.Text = "WriteDSFID";
             this.btnWriteDsfid.Click += new System.EventHandler(this.btnWriteDsfid_Click);
 
             this.btnLockDsfid.Font = new System.Drawing.Font("Tahoma", 8F, ((System.Drawing.FontStyle)(System.Drawing.FontStyle.Regular)));
-            this.btnLockDsfid.Location = new System.Drawing.Point(181, 208);
+            this.btnLockDsfid.Location = new System.Drawing.Point(152, 208);
             this.btnLockDsfid.Name = "btnLockDsfid";
-            this.btnLockDsfid.Size = new System.Drawing.Size(55, 23);
+            this.btnLockDsfid.Size = new System.Drawing.Size(84, 23);
             this.btnLockDsfid.TabIndex = 14;
             this.btnLockDsfid.Text = "LockDSFID";
             this.btnLockDsfid.Click += new System.EventHandler(this.btnLockDsfid_Click);

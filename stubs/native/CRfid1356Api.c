@@ -115,7 +115,7 @@ static void load(const char *dir)
         line[strcspn(line, "\r\n")] = 0;
         n = sscanf(line, "%255s %255s %255s %255s %255s", a, b, c, d, e);
         if (!strcmp(a, "firmware") && n >= 2)
-            snprintf(firmware, sizeof firmware, "%s", strstr(line, b));
+            snprintf(firmware, sizeof firmware, "%s", line + 8 + strspn(line + 8, " \t"));
         else if (!strcmp(a, "mifare") && !strcmp(b, "uid") && n == 3)
             mf.present = 1, snprintf(mf.uid, TEXT, "%s", c);
         else if (!strcmp(a, "mifare") && !strcmp(b, "type") && n == 3)
@@ -217,7 +217,7 @@ static int args(const uint16_t *block, const uint16_t *keyType, const uint16_t *
     char t[TEXT], k[TEXT];
     int b = number(block);
     *ret = INVALID_ARGS;
-    if (!opened) *ret = NOT_OPEND;
+    if (!opened) *ret = NOT_OPEND, b = -1;
     else if (b < 0 || b >= MF_BLOCKS || !text(keyType, t) || !text(keySet, k) || strlen(t) != 1 || strlen(k) != 1
              || !strchr("AB", t[0]) || !strchr("012", k[0])) b = -1;
     else *type = t[0] - 'A', *set = k[0] - '0';
