@@ -242,14 +242,9 @@ namespace Camera
 			captureSetupInfo.SensorSetup.Resol = (CAM_RESOL)cbxResolution.SelectedIndex;
 			captureSetupInfo.imgFormat = IMG_ENCODE_FORMAT.IMG_FMT_JPEG;
 			captureSetupInfo.nJpegQuality = 100;
-			// Date parts are joined without padding, so 2024-01-02 03:04:05 becomes 20241234 5
-			// digits run together as "202412345.jpg"; different times can produce the same name.
-			captureSetupInfo.sSavePath = szPath + DateTime.Now.Year
-											+ DateTime.Now.Month
-											+ DateTime.Now.Day
-											+ DateTime.Now.Hour
-											+ DateTime.Now.Minute
-											+ DateTime.Now.Second + ".jpg";
+			// Date parts are zero-padded, so 2024-01-02 03:04:05 becomes "20240102030405.jpg" and
+			// different times give different names.
+			captureSetupInfo.sSavePath = szPath + DateTime.Now.ToString("yyyyMMddHHmmss") + ".jpg";
 
 			// The wait cursor stays until the completion callback runs or Capture fails here.
 			Cursor.Current = Cursors.WaitCursor;
