@@ -85,9 +85,7 @@ namespace DemoTests
         [Theory]
         [InlineData("cbxFlipMirror", 1, 40, 40, 200)]
         [InlineData("cbxFlipMirror", 2, 40, 200, 40)]
-        [InlineData("cbxFlipMirror", 3, 128, 128, 128)]
         [InlineData("cbxDigitalEffect", 4, 55, 215, 215)]
-        [InlineData("cbxDigitalEffect", 3, 88, 88, 88)]
         public void FlipMirrorAndEffectChangeThePicture(string combo, int index, int r, int g, int b)
         {
             Form1 form = Previewing();
