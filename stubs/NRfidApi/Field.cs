@@ -1,10 +1,8 @@
 // Stand-in support for the UHF RFID reader library (NRfidApi): the reader's settings
-// (uhf-reader.txt) and the tags in its field (uhf-tags.txt), read from the device data folder once
-// per process; reads, writes, locks and kills change this copy.
+// (uhf-reader.txt) and the tags in its field (uhf-tags.txt), read from a data folder the first time
+// it is used; reads, writes, locks and kills change this copy for the life of the process.
 using System;
 using System.Collections.Generic;
-using System.Globalization;
-using System.Text;
 using DeviceStandIn;
 
 namespace NRfidApi
