@@ -113,7 +113,7 @@ namespace RF900Demo
             // 
             this.AutoScaleDimensions = new System.Drawing.SizeF(96F, 96F);
             this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi;
-            this.ClientSize = new System.Drawing.Size(240, 268);
+            this.ClientSize = new System.Drawing.Size(240, 150);
             this.Controls.Add(this.btnOK);
             this.Controls.Add(this.nudQValue);
             this.Controls.Add(this.label4);
