@@ -316,7 +316,7 @@ namespace RFID_SelectCommands
                 // Tells the reader to use the select masks for this read.
                 rfid.Selects = 1; //Usw Select Mask.
 
-                rfid.ReadEpcEx(false, RFID_READ_TYPE.RFID_READ_TYPE_TID, SelMaskParams, (uint)SelMaskParams.Length, null);
+                result = rfid.ReadEpcEx(false, RFID_READ_TYPE.RFID_READ_TYPE_TID, SelMaskParams, (uint)SelMaskParams.Length, null);
             }
 
             // Shared error report; errName says which read call produced the failure.
