@@ -275,7 +275,6 @@ namespace NRfidApi
         string Report(Tag tag, RFID_READ_TYPE type)
         {
             string text = tag.PcEpc;
-            if (type == RFID_READ_TYPE.RFID_READ_EPC_AND_USER) text += " USER:" + tag.User;
             if (type == RFID_READ_TYPE.RFID_READ_TYPE_TID) text += " TID:" + tag.Tid;
             if ((extended & EXTENDED_INFORMATION.RSSI) != 0) text += " RSSI:" + tag.Rssi;
             if ((extended & EXTENDED_INFORMATION.PHASE) != 0) text += " PHASE:" + tag.Phase;
