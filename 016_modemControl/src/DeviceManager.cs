@@ -438,7 +438,7 @@ namespace modemControl
                 if ( m_Modem.IsOpen() == false )
                     return false;
 
-                if ( m_Modem.SimQueryCardHolderStatus() != MODEM_SIM_PIN_AUTH_STATUS.AUTH_STATUS_NO_SIM )
+                if ( m_Modem.SimQueryCardHolderStatus() == MODEM_SIM_PIN_AUTH_STATUS.AUTH_STATUS_NO_SIM )
                 {
                     m_isSimInserted = false;
                 }
@@ -896,8 +896,8 @@ namespace modemControl
         }
         
 		/// <summary>
-		/// Rewrites the Hayes init command stored in an existing entry's device config. It returns
-		/// false for an empty name or when the entry can't be read.
+		/// Rewrites an existing entry's phone number and the Hayes init command stored in its
+		/// device config. It returns false for an empty name or when the entry can't be read.
 		/// </summary>
 		private bool UpdateRasEntryName( string entryName, string APN, string phoneNumbrer )
 		{
@@ -933,6 +933,8 @@ namespace modemControl
 			{
 				return ret;
 			}
+
+            rasEntry.szLocalPhoneNumber = phoneNumbrer;
 
             // Example: APN "abc" gives +CGDCONT=1,"IP","abc", which is 21 characters.
             command = string.Format("+CGDCONT=1,\"IP\",\"{0}\"", APN);

@@ -144,9 +144,8 @@ namespace modemControl
 			{
 				MessageBox.Show(ex.Message);
 				Application.Exit();
+				return;
 			}
-			// This runs even after the catch. If DeviceManager's constructor threw, devManager is
-			// null here, and Application.Exit does not stop this method from continuing.
 			if (this.devManager.isLTE)
 			{
 				this.m_iconStatus = Resources.lte_ico_off_2;
