@@ -20,7 +20,8 @@ namespace DemoTests
         static readonly string Data = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "modem-control");
         static readonly string ApnList = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ApnList.xml");
 
-        /// <summary>Starts fmMain as Main does, with the tests' operator list in \Windows, no copy
+        /// <summary>Starts fmMain as Main does (on the UI thread's context that Application.Run
+        /// installs), with the tests' operator list in \Windows, no copy
         /// of it yet and the saved profile given (none: no gprs.ini); returns once the device
         /// manager's first look at the modem (after 100 ms) is over.</summary>
         static fmMain Start(string data, string profile = null)
@@ -32,6 +33,7 @@ namespace DemoTests
             Directory.CreateDirectory("\\Flash Disk\\Phone_UI");
             File.Delete(Profile);
             if (profile != null) File.WriteAllText(Profile, profile);
+            System.Threading.SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
             fmMain form = new fmMain();
             form.Show();
             Ui.WaitFor(() => false, 300);
