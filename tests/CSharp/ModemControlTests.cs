@@ -20,10 +20,10 @@ namespace DemoTests
         static readonly string Data = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "modem-control");
         static readonly string ApnList = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ApnList.xml");
 
-        /// <summary>Starts fmMain as Main does (on the UI thread's context that Application.Run
-        /// installs), with the tests' operator list in \Windows, no copy
-        /// of it yet and the saved profile given (none: no gprs.ini); returns once the device
-        /// manager's first look at the modem (after 100 ms) is over.</summary>
+        /// <summary>Starts fmMain as Main does (on the UI context Application.Run installs), with
+        /// the tests' operator list in \Windows, no copy of it yet and the saved profile given
+        /// (none: no gprs.ini); returns once the device manager's first look at the modem (after
+        /// 100 ms) is over.</summary>
         static fmMain Start(string data, string profile = null)
         {
             Ui.UseData(data);
