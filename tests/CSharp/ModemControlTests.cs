@@ -284,11 +284,11 @@ namespace DemoTests
             Assert.Equal("South Korea/LANTELIN", seen["default"]);
             Assert.Equal("Telekom internet.telekom.example telekom", seen["country"]);
             Assert.Equal("web.vodafone.example ", seen["operator"]);
-            Assert.Equal("*99***1# False 10.1.2.3", seen["apn"]);
+            Assert.Equal("*99***1# False 127.0.0.3", seen["apn"]);
             Assert.Equal("False", seen["ip"]);
             IniFile ini = new IniFile();
             ini.Load(Profile);
-            Assert.Equal("Germany|Telekom|m2m.telekom.example|1|262|0|10.1.2.3", string.Join("|", new[] {
+            Assert.Equal("Germany|Telekom|m2m.telekom.example|1|262|0|127.0.0.3", string.Join("|", new[] {
                 ini.GetKeyValue("Profile", "CountryName"), ini.GetKeyValue("Profile", "ISP"), ini.GetKeyValue("Profile", "Apn"),
                 ini.GetKeyValue("Profile", "AreaCode"), ini.GetKeyValue("Profile", "RegionCode"), ini.GetKeyValue("Profile", "UseDHCP"),
                 ini.GetKeyValue("Profile", "IPADDR") }));
@@ -370,11 +370,11 @@ namespace DemoTests
             added.MCC = 208;
             added.MNC = 1;
             added.DHCP = false;
-            added.IPAddress = "10.0.0.9";
+            added.IPAddress = "127.0.0.9";
             Assert.True(list.updateOperatorParms(added));
             list.SaveXml();
             OpParams read = new OperatorInfos(path).getOperatorParms("France", "Orange")[0];
-            Assert.Equal("France Orange orange.example 208 1 *99# False 10.0.0.9", string.Join(" ", new object[] {
+            Assert.Equal("France Orange orange.example 208 1 *99# False 127.0.0.9", string.Join(" ", new object[] {
                 read.Country, read.Operator, read.APN, read.MCC, read.MNC, read.PhoneNum, read.DHCP, read.IPAddress }));
             Assert.Empty(new OperatorInfos(path).getOperatorParms("Germany", "Orange"));
         }
