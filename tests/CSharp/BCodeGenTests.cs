@@ -44,19 +44,18 @@ namespace DemoTests
         }
 
         [Fact]
-        public void ZXingOneDBarcodeDrawsItsLabelOnlyWhenAsked()
+        public void ZXingBarcodeDrawsItsLabelOnlyWhenAskedAtTheGivenSize()
         {
-            Assert.True(Labelled(Run("64", "1234567", "1", "60", "200")));
+            Bitmap labelled = Run("64", "1234567", "1", "60", "200");
+            Assert.True(Labelled(labelled));
+            Assert.Equal(new Size(200, 60), labelled.Size);
             Assert.False(Labelled(Run("64", "1234567", "0", "60", "200")));
         }
 
         [Fact]
-        public void ZXingBarcodeTakesTheDefaultOrTheGivenSize()
+        public void ZXingBarcodeTakesTheDefaultSize()
         {
-            Bitmap qr = Run("2048", "HELLO", "1");
-            Assert.Equal(new Size(100, 100), qr.Size);
-            qr = Run("2048", "HELLO", "1", "120", "80");
-            Assert.Equal(new Size(80, 120), qr.Size);
+            Assert.Equal(new Size(100, 100), Run("2048", "HELLO", "1").Size);
         }
 
         [Fact]

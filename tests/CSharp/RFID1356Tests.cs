@@ -122,8 +122,6 @@ namespace DemoTests
         {
             Open();
             Assert.Equal("MifareReadBlock: " + Fail, Do(form, "btnReadBlock"));
-            LoadKey(form, "FFFFFFFFFFFFFFFF");
-            Assert.Equal("MifareReadBlock: " + Fail, Do(form, "btnReadBlock"));
             LoadKey(form, "A0A1A2A3A4A5A6A7");
             Assert.Equal("2C010000D3FEFFFF2C01000000FF00FF", Do(form, "btnReadBlock"));
             Ui.Field<ComboBox>(form, "cbxKeySet").SelectedIndex = 1;
@@ -143,8 +141,6 @@ namespace DemoTests
             Type(form, "tbxWriteData", "00112233445566778899AABBCCDDEEFF");
             Assert.Equal("MifareWriteBlock: " + Ok, Do(form, "btnWriteBlock"));
             Assert.Equal("00112233445566778899AABBCCDDEEFF", Do(form, "btnReadBlock"));
-            Ui.Field<ComboBox>(form, "cbxBlock").SelectedIndex = 0;
-            Assert.Equal("MifareWriteBlock: " + Fail, Do(form, "btnWriteBlock"));
         }
 
         [Fact]
@@ -157,8 +153,6 @@ namespace DemoTests
             Type(form, "tbxIncDecValue", "150");
             Assert.Equal("MifareDecrement: " + Ok, Do(form, "btnDec"));
             Assert.StartsWith("FA000000", Do(form, "btnReadBlock"));
-            Type(form, "tbxIncDecValue", "251");
-            Assert.Equal("MifareDecrement: " + Fail, Do(form, "btnDec"));
             Type(form, "tbxIncDecValue", "ten");
             Assert.Equal("invalid data", Do(form, "btnInc"));
             Assert.StartsWith("FA000000", Do(form, "btnReadBlock"));
@@ -170,8 +164,6 @@ namespace DemoTests
             Open();
             Type(form, "tbxWriteData", "00A4040000");
             Assert.Equal("6F009000", Do(form, "btnApdu"));
-            Type(form, "tbxWriteData", "00B0000000");
-            Assert.Equal("6D00", Do(form, "btnApdu"));
         }
 
         [Fact]

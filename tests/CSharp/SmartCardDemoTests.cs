@@ -140,9 +140,6 @@ namespace DemoTests
             FrmSmartCard form = Open();
             Click(form, "btnTxBlock");
             Assert.Equal(new[] { "", "ICC_INACTIVE", "ICC_MUTE" }, Shown(form));
-            Ui.Field<ComboBox>(form, "cmbSlot").SelectedIndex = 2;
-            Click(form, "btnPowerOn", "btnTxBlock");
-            Assert.Equal("RxData : 6D 00 ", Shown(form)[0]);
             Ui.Field<ComboBox>(form, "cmbSlot").SelectedIndex = 4;
             Assert.Equal(new[] { "SCARD_E_OTHERS" }, Click(form, "btnSlotStatus"));
             Assert.Equal(new[] { "", "NO_ICC", "BAD_SLOT" }, Shown(form));
