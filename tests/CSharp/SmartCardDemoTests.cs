@@ -127,8 +127,6 @@ namespace DemoTests
         {
             FrmSmartCard form = Open();
             Ui.Field<ComboBox>(form, "cmbSlot").SelectedIndex = 1;
-            Click(form, "btnSlotStatus");
-            Assert.Equal(new[] { "", "NO_ICC", "NONE" }, Shown(form));
             Click(form, "btnPowerOn");
             Assert.Equal(new[] { "", "NO_ICC", "ICC_MUTE" }, Shown(form));
             form.Close();

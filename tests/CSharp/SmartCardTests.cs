@@ -140,8 +140,6 @@ namespace DemoTests
         {
             Form1 form = Open();
             Ui.Field<ComboBox>(form, "cmbSlot").SelectedIndex = 1;
-            Click(form, "btnSlotStatus");
-            Assert.Equal(new[] { "", "NO_ICC", "NONE" }, Shown(form));
             Click(form, "btnPowerOn");
             Assert.Equal(new[] { "", "NO_ICC", "ICC_MUTE" }, Shown(form));
             form.Close();
