@@ -65,7 +65,7 @@ namespace modemControl
         /// <summary>
         /// Sets the key, adding it (and its section) when missing.
         /// </summary>
-        public bool SetKeyValue(string section, string key, string value)
+        public void SetKeyValue(string section, string key, string value)
         {
             AddSection(section);
             string[] entry = FindKey(section, key);
@@ -77,7 +77,6 @@ namespace modemControl
             {
                 entry[1] = value;
             }
-            return true;
         }
 
         /// <summary>

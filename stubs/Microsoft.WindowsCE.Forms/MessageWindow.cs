@@ -1,6 +1,6 @@
 // Stand-in for the Compact Framework's MessageWindow (Microsoft.WindowsCE.Forms), written from its
-// callers in this repository: a window that only receives messages. A message posted or sent to
-// its Hwnd is delivered to WndProc on the thread that created the window.
+// callers in this repository: a window that only receives messages. A message posted to its Hwnd
+// is delivered to WndProc on the thread that created the window.
 using System;
 using System.Collections.Generic;
 using System.Threading;
@@ -54,19 +54,6 @@ namespace Microsoft.WindowsCE.Forms
                 window.context.Post(delegate { if (Find(copy.HWnd) == window) window.Deliver(copy); }, null);
             else
                 ThreadPool.QueueUserWorkItem(delegate { if (Find(copy.HWnd) == window) window.Deliver(copy); });
-        }
-
-        /// <summary>Delivers the message on the window's thread and waits for it.</summary>
-        public static void SendMessage(ref Message m)
-        {
-            MessageWindow window = Find(m.HWnd);
-            if (window == null) return;
-            Message[] box = { m };
-            if (window.context != null && SynchronizationContext.Current != window.context)
-                window.context.Send(delegate { window.WndProc(ref box[0]); }, null);
-            else
-                window.WndProc(ref box[0]);
-            m.Result = box[0].Result;
         }
 
         public void Dispose()

@@ -1,19 +1,14 @@
 /* Stand-in for the power notification library PowerNotifications.dll, built as
  * libPowerNotifications.so: only the functions the parts import, written from their callers in
- * this repository. It keeps the window that asked for resume messages; this desktop never
- * suspends, so none is sent. */
+ * this repository. This desktop never suspends, so no resume message is sent. */
 #include <stddef.h>
-
-static void *resumeWindow = NULL;
 
 int RequestResumeNotificationByMessage(void *hWnd)
 {
-    resumeWindow = hWnd;
     return hWnd != NULL;
 }
 
 int StopResumeNotification(void)
 {
-    resumeWindow = NULL;
     return 1;
 }
