@@ -130,7 +130,6 @@ namespace NRfidApi
 
         public uint AirDuty
         {
-            get { return Number("AirDuty"); }
             set { SetSetting("AirDuty", value); }
         }
 
@@ -149,14 +148,12 @@ namespace NRfidApi
         /// <summary>Seconds an operation runs before it ends by itself; 0 runs until Stop.</summary>
         public uint OperationTime
         {
-            get { return operationTime; }
             set { operationTime = value; }
         }
 
         /// <summary>1: the select filters of ReadEpcEx decide which tags take part.</summary>
         public uint Selects
         {
-            get { return selects; }
             set { selects = value; }
         }
 
@@ -248,8 +245,7 @@ namespace NRfidApi
 
         public RFID_RESULT ReadEpc(bool sync, RFID_READ_TYPE type, ref RFIDMASKPARAMS mask, string buffer)
         {
-            RFIDMASKPARAMS m = mask;
-            return Start(type, delegate(Tag t) { return t.Matches(m.MemBank, m.nOffSet, m.MaskPattern); }, true);
+            return Start(type, MaskOf(mask), true);
         }
 
         public RFID_RESULT ReadEpcEx(bool sync, RFID_READ_TYPE type, ref RFIDMASKPARAMS_EX mask, string buffer)

@@ -52,10 +52,11 @@ namespace DemoTests
         }
 
         [Fact]
-        public void InventoryWithAMaskListsTheMatchingTag()
+        public void InventoryWithAMaskListsOnlyTheMatchingTag()
         {
             Form1 form = Open();
             Assert.Equal(new[] { Tag2, Stopped }, Inventory(form, "radioMask", "30005555"));
+            Assert.Equal(new[] { Stopped }, Inventory(form, "radioMask", "3000FFFF"));
             form.Close();
         }
 
@@ -76,14 +77,6 @@ namespace DemoTests
             Assert.Equal(new[] { Tag1, Stopped }, Inventory(form, "radioSelMask", "3000", "30001111"));
             Assert.Equal(SESSION_TYPE.SESSION_TYPE_2, Form1.rfid.Session);
             Assert.Equal(INVENTORIED_STATE.INVENTORIED_STATE_B, Form1.rfid.InventoryTarget);
-            form.Close();
-        }
-
-        [Fact]
-        public void AMaskThatMatchesNoTagListsNone()
-        {
-            Form1 form = Open();
-            Assert.Equal(new[] { Stopped }, Inventory(form, "radioMask", "3000FFFF"));
             form.Close();
         }
 
