@@ -21,6 +21,7 @@ Public Class RFIDVBTests
         For Each item As ListViewItem In List(form).Items
             texts.Add(item.Text)
         Next
+        texts.Sort()
         Return texts.ToArray()
     End Function
 
