@@ -3,6 +3,7 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
+using System.Threading;
 
 namespace DeviceStandIn
 {
@@ -38,6 +39,16 @@ namespace DeviceStandIn
                 lines.Add(line);
             }
             return lines;
+        }
+
+        /// <summary>Runs work on the context a part registered on (its UI thread), else on the
+        /// thread pool.</summary>
+        public static void Post(SynchronizationContext context, SendOrPostCallback work)
+        {
+            if (context != null)
+                context.Post(work, null);
+            else
+                ThreadPool.QueueUserWorkItem(delegate { work(null); });
         }
 
         /// <summary>Writes value into a caller's buffer string in place, NUL-terminated.</summary>

@@ -4,6 +4,7 @@
 using System;
 using System.Collections.Generic;
 using System.Threading;
+using DeviceStandIn;
 using System.Windows.Forms;
 
 namespace Microsoft.WindowsCE.Forms
@@ -50,10 +51,7 @@ namespace Microsoft.WindowsCE.Forms
             MessageWindow window = Find(m.HWnd);
             if (window == null) return;
             Message copy = m;
-            if (window.context != null)
-                window.context.Post(delegate { if (Find(copy.HWnd) == window) window.Deliver(copy); }, null);
-            else
-                ThreadPool.QueueUserWorkItem(delegate { if (Find(copy.HWnd) == window) window.Deliver(copy); });
+            DeviceData.Post(window.context, delegate { if (Find(copy.HWnd) == window) window.Deliver(copy); });
         }
 
         public void Dispose()

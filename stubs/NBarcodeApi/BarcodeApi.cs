@@ -65,10 +65,7 @@ namespace NBarcodeApi
             int bar = code.IndexOf('|');
             lastType = bar < 0 ? "" : code.Substring(0, bar);
             lastData = code.Substring(bar + 1);
-            if (context != null)
-                context.Post(delegate { Raise(); }, null);
-            else
-                Raise();
+            DeviceData.Post(context, delegate { Raise(); });
             return BARCODE_RESULT.BARCODE_RESULT_OK;
         }
 

@@ -256,10 +256,7 @@ namespace NCamApi
             {
                 return CAM_RESULT.CAM_ERROR_SAVE;
             }
-            if (context != null)
-                context.Post(delegate { Raise(CAMERAMSG.CAMERAMSG_CAPTURE_COMPLETED); }, null);
-            else
-                Raise(CAMERAMSG.CAMERAMSG_CAPTURE_COMPLETED);
+            DeviceData.Post(context, delegate { Raise(CAMERAMSG.CAMERAMSG_CAPTURE_COMPLETED); });
             return CAM_RESULT.CAM_SUCCESS;
         }
 

@@ -256,10 +256,7 @@ namespace NModemApi
 
         void Later(SendOrPostCallback work)
         {
-            if (context != null)
-                context.Post(work, null);
-            else
-                ThreadPool.QueueUserWorkItem(delegate { work(null); });
+            DeviceData.Post(context, work);
         }
 
         void Raise(MODEM_SYS_NOTI noti)

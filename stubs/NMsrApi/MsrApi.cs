@@ -66,10 +66,7 @@ namespace NMsrApi
             string[] card = cards[next++].Split('|');
             for (int i = 0; i < tracks.Length; i++)
                 tracks[i] = i < card.Length ? card[i].Trim() : "";
-            if (context != null)
-                context.Post(delegate { Swiped(); }, null);
-            else
-                Swiped();
+            DeviceData.Post(context, delegate { Swiped(); });
             return MSR_RESULT.MSR_SUCCESS;
         }
 

@@ -9,6 +9,7 @@ using System.Collections.Generic;
 using System.Diagnostics;
 using System.Globalization;
 using System.Threading;
+using DeviceStandIn;
 
 namespace NRfidApi
 {
@@ -230,8 +231,7 @@ namespace NRfidApi
                 RfidCallbackProc proc = callback;
                 if (opened && ofRun == run && proc != null) proc(data);
             };
-            if (context != null) context.Post(deliver, null);
-            else ThreadPool.QueueUserWorkItem(delegate { deliver(null); });
+            DeviceData.Post(context, deliver);
         }
 
         #endregion
