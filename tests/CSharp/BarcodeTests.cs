@@ -11,11 +11,7 @@ namespace DemoTests
     {
         static Form1 Open(string data)
         {
-            Ui.UseData(data);
-            Form1 form = null;
-            Ui.Answering(() => form = new Form1());
-            form.Show();
-            return form;
+            return Ui.Open<Form1>(data);
         }
 
         static ListView List(Form1 form) { return Ui.Field<ListView>(form, "listView1"); }

@@ -15,11 +15,7 @@ namespace DemoTests
 
         static Form1 Open(string data)
         {
-            Ui.UseData(data);
-            Form1 form = null;
-            Ui.Answering(() => form = new Form1());
-            form.Show();
-            return form;
+            return Ui.Open<Form1>(data);
         }
 
         /// <summary>What the preview box shows at the middle of its top-left quarter.</summary>

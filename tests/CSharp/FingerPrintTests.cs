@@ -10,11 +10,7 @@ namespace DemoTests
     {
         static Form1 Open()
         {
-            Ui.UseData("fingerprint");
-            Form1 form = null;
-            Ui.Answering(() => form = new Form1());
-            form.Show();
-            return form;
+            return Ui.Open<Form1>("fingerprint");
         }
 
         static string Status(Form1 form) { return Ui.Field<Label>(form, "labelStatus").Text; }

@@ -16,11 +16,7 @@ namespace DemoTests
 
         static frmMain Open(string data)
         {
-            Ui.UseData(data);
-            frmMain form = null;
-            Ui.Answering(() => form = new frmMain());
-            form.Show();
-            return form;
+            return Ui.Open<frmMain>(data);
         }
 
         static void Close(frmMain form)

@@ -11,11 +11,7 @@ namespace DemoTests
     {
         static Form1 Open()
         {
-            Ui.UseData("uhf-unit");
-            Form1 form = null;
-            Ui.Answering(() => form = new Form1());
-            form.Show();
-            return form;
+            return Ui.Open<Form1>("uhf-unit");
         }
 
         static string Log(Form1 form)

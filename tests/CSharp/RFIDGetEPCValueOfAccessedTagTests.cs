@@ -12,11 +12,7 @@ namespace DemoTests
     {
         static Form1 Open(string data)
         {
-            Ui.UseData(data);
-            Form1 form = null;
-            Ui.Answering(() => form = new Form1());
-            form.Show();
-            return form;
+            return Ui.Open<Form1>(data);
         }
 
         static List<string> Lines(Form1 form)

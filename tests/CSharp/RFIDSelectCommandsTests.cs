@@ -17,11 +17,7 @@ namespace DemoTests
 
         static Form1 Open()
         {
-            Ui.UseData("uhf");
-            Form1 form = null;
-            Ui.Answering(() => form = new Form1());
-            form.Show();
-            return form;
+            return Ui.Open<Form1>("uhf");
         }
 
         static List<string> Lines(Form1 form)

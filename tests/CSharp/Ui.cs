@@ -29,7 +29,18 @@ namespace DemoTests
             return dir;
         }
 
-        /// <summary>Pumps the UI thread until the condition holds; false after the timeout.</summary>
+        /// <summary>Points the stand-ins at tests/data/name, builds the form as Main does (answering
+        /// the boxes its constructor opens) and shows it.</summary>
+        public static T Open<T>(string data) where T : Form, new()
+        {
+            UseData(data);
+            T form = null;
+            Answering(() => form = new T());
+            form.Show();
+            return form;
+        }
+
+                /// <summary>Pumps the UI thread until the condition holds; false after the timeout.</summary>
         public static bool WaitFor(Func<bool> condition, int timeoutMs = 5000)
         {
             Stopwatch watch = Stopwatch.StartNew();
