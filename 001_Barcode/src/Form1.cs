@@ -145,6 +145,7 @@ namespace Barcode
             // 
             // cbxLightMode
             // 
+            this.cbxLightMode.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
             this.cbxLightMode.Font = new System.Drawing.Font("Tahoma", 8F, System.Drawing.FontStyle.Regular);
             this.cbxLightMode.Location = new System.Drawing.Point(3, 188);
             this.cbxLightMode.Name = "cbxLightMode";
@@ -153,6 +154,7 @@ namespace Barcode
             // 
             // cbxLeaveLightOn
             // 
+            this.cbxLeaveLightOn.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
             this.cbxLeaveLightOn.Font = new System.Drawing.Font("Tahoma", 8F, System.Drawing.FontStyle.Regular);
             this.cbxLeaveLightOn.Location = new System.Drawing.Point(3, 213);
             this.cbxLeaveLightOn.Name = "cbxLeaveLightOn";

@@ -247,6 +247,7 @@ namespace SmartCard_Demo
 			// 
 			// cmbMode
 			// 
+			this.cmbMode.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
 			this.cmbMode.Location = new System.Drawing.Point(160, 0);
 			this.cmbMode.Name = "cmbMode";
 			this.cmbMode.Size = new System.Drawing.Size(78, 23);
@@ -254,6 +255,7 @@ namespace SmartCard_Demo
 			// 
 			// cmbVolt
 			// 
+			this.cmbVolt.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
 			this.cmbVolt.Location = new System.Drawing.Point(80, 0);
 			this.cmbVolt.Name = "cmbVolt";
 			this.cmbVolt.Size = new System.Drawing.Size(78, 23);
@@ -261,6 +263,7 @@ namespace SmartCard_Demo
 			// 
 			// cmbSlot
 			// 
+			this.cmbSlot.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
 			this.cmbSlot.Location = new System.Drawing.Point(1, 0);
 			this.cmbSlot.Name = "cmbSlot";
 			this.cmbSlot.Size = new System.Drawing.Size(78, 23);

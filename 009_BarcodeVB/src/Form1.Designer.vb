@@ -101,6 +101,7 @@ Partial Public Class Form1
         '
         'cbxLeaveLightOn
         '
+        Me.cbxLeaveLightOn.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cbxLeaveLightOn.Font = New System.Drawing.Font("Tahoma", 8.0!, System.Drawing.FontStyle.Regular)
         Me.cbxLeaveLightOn.Location = New System.Drawing.Point(5, 214)
         Me.cbxLeaveLightOn.Name = "cbxLeaveLightOn"
@@ -109,6 +110,7 @@ Partial Public Class Form1
         '
         'cbxLightMode
         '
+        Me.cbxLightMode.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cbxLightMode.Font = New System.Drawing.Font("Tahoma", 8.0!, System.Drawing.FontStyle.Regular)
         Me.cbxLightMode.Location = New System.Drawing.Point(5, 189)
         Me.cbxLightMode.Name = "cbxLightMode"

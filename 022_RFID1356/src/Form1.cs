@@ -249,18 +249,21 @@ namespace RFID_1356
             this.label5.Size = new System.Drawing.Size(49, 14);
             this.label5.Text = "KeyData";
 
+            this.cbxKeySet.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
             this.cbxKeySet.Font = new System.Drawing.Font("Tahoma", 8F, ((System.Drawing.FontStyle)(System.Drawing.FontStyle.Regular)));
             this.cbxKeySet.Location = new System.Drawing.Point(179, 179);
             this.cbxKeySet.Name = "cbxKeySet";
             this.cbxKeySet.Size = new System.Drawing.Size(53, 19);
             this.cbxKeySet.TabIndex = 21;
 
+            this.cbxKeyType.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
             this.cbxKeyType.Font = new System.Drawing.Font("Tahoma", 8F, ((System.Drawing.FontStyle)(System.Drawing.FontStyle.Regular)));
             this.cbxKeyType.Location = new System.Drawing.Point(125, 179);
             this.cbxKeyType.Name = "cbxKeyType";
             this.cbxKeyType.Size = new System.Drawing.Size(53, 19);
             this.cbxKeyType.TabIndex = 20;
 
+            this.cbxBlock.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
             this.cbxBlock.Font = new System.Drawing.Font("Tahoma", 8F, ((System.Drawing.FontStyle)(System.Drawing.FontStyle.Regular)));
             this.cbxBlock.Location = new System.Drawing.Point(70, 179);
             this.cbxBlock.Name = "cbxBlock";
@@ -378,6 +381,7 @@ namespace RFID_1356
             this.label7.Size = new System.Drawing.Size(52, 14);
             this.label7.Text = "CardType";
 
+            this.cbxCardType.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
             this.cbxCardType.Font = new System.Drawing.Font("Tahoma", 8F, ((System.Drawing.FontStyle)(System.Drawing.FontStyle.Regular)));
             this.cbxCardType.Location = new System.Drawing.Point(5, 179);
             this.cbxCardType.Name = "cbxCardType";

@@ -159,12 +159,14 @@ namespace RFID_1356
             this.label2.Size = new System.Drawing.Size(37, 14);
             this.label2.Text = "Count";
 
+            this.cbxBlock.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
             this.cbxBlock.Font = new System.Drawing.Font("Tahoma", 8F, ((System.Drawing.FontStyle)(System.Drawing.FontStyle.Regular)));
             this.cbxBlock.Location = new System.Drawing.Point(5, 93);
             this.cbxBlock.Name = "cbxBlock";
             this.cbxBlock.Size = new System.Drawing.Size(61, 19);
             this.cbxBlock.TabIndex = 2;
 
+            this.cbxCount.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
             this.cbxCount.Font = new System.Drawing.Font("Tahoma", 8F, ((System.Drawing.FontStyle)(System.Drawing.FontStyle.Regular)));
             this.cbxCount.Location = new System.Drawing.Point(70, 93);
             this.cbxCount.Name = "cbxCount";

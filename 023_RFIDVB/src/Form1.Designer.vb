@@ -141,6 +141,7 @@ Partial Class Form1
         '
         'comboBox3
         '
+        Me.comboBox3.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.comboBox3.Location = New System.Drawing.Point(125, 160)
         Me.comboBox3.Name = "comboBox3"
         Me.comboBox3.Size = New System.Drawing.Size(47, 23)
@@ -155,6 +156,7 @@ Partial Class Form1
         '
         'comboBox2
         '
+        Me.comboBox2.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.comboBox2.Location = New System.Drawing.Point(66, 160)
         Me.comboBox2.Name = "comboBox2"
         Me.comboBox2.Size = New System.Drawing.Size(55, 23)
@@ -169,6 +171,7 @@ Partial Class Form1
         '
         'comboBox1
         '
+        Me.comboBox1.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.comboBox1.Location = New System.Drawing.Point(8, 160)
         Me.comboBox1.Name = "comboBox1"
         Me.comboBox1.Size = New System.Drawing.Size(52, 23)

@@ -48,6 +48,7 @@ Partial Class frmLock
         '
         'cbxAction
         '
+        Me.cbxAction.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cbxAction.Location = New System.Drawing.Point(68, 207)
         Me.cbxAction.Name = "cbxAction"
         Me.cbxAction.Size = New System.Drawing.Size(160, 23)

@@ -69,6 +69,7 @@ Partial Class frmRead
         '
         'cbxPreDefined
         '
+        Me.cbxPreDefined.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cbxPreDefined.Location = New System.Drawing.Point(1, 211)
         Me.cbxPreDefined.Name = "cbxPreDefined"
         Me.cbxPreDefined.Size = New System.Drawing.Size(217, 23)
@@ -117,6 +118,7 @@ Partial Class frmRead
         '
         'cbxWordCnt
         '
+        Me.cbxWordCnt.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cbxWordCnt.Location = New System.Drawing.Point(159, 162)
         Me.cbxWordCnt.Name = "cbxWordCnt"
         Me.cbxWordCnt.Size = New System.Drawing.Size(59, 23)
@@ -124,6 +126,7 @@ Partial Class frmRead
         '
         'cbxWordPtr
         '
+        Me.cbxWordPtr.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cbxWordPtr.Location = New System.Drawing.Point(94, 162)
         Me.cbxWordPtr.Name = "cbxWordPtr"
         Me.cbxWordPtr.Size = New System.Drawing.Size(59, 23)
@@ -147,6 +150,7 @@ Partial Class frmRead
         '
         'cbxMemBank
         '
+        Me.cbxMemBank.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cbxMemBank.Location = New System.Drawing.Point(3, 162)
         Me.cbxMemBank.Name = "cbxMemBank"
         Me.cbxMemBank.Size = New System.Drawing.Size(85, 23)

@@ -117,6 +117,7 @@ Partial Class frmWrite
         '
         'cbxWordPtr
         '
+        Me.cbxWordPtr.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cbxWordPtr.Location = New System.Drawing.Point(103, 160)
         Me.cbxWordPtr.Name = "cbxWordPtr"
         Me.cbxWordPtr.Size = New System.Drawing.Size(59, 23)
@@ -124,6 +125,7 @@ Partial Class frmWrite
         '
         'cbxMemBank
         '
+        Me.cbxMemBank.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cbxMemBank.Location = New System.Drawing.Point(12, 160)
         Me.cbxMemBank.Name = "cbxMemBank"
         Me.cbxMemBank.Size = New System.Drawing.Size(85, 23)

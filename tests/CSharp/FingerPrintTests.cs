@@ -1,5 +1,6 @@
 extern alias p012;
 
+using System;
 using System.Windows.Forms;
 using Xunit;
 using Form1 = p012::FingerPrint.Form1;
@@ -69,6 +70,21 @@ namespace DemoTests
             Assert.Equal(new[] { "Erase ID = 3 Success", "1" }, new[] { Status(form), Count(form) });
             Click(form, "buttonErase");
             Assert.Equal(new[] { "Erase ID = 3 Failed", "1" }, new[] { Status(form), Count(form) });
+            form.Close();
+        }
+
+        [Fact]
+        public void TheIdListRefusesTypedTextAndEraseTakesThePickedId()
+        {
+            Form1 form = Open();
+            ComboBox ids = Ui.Field<ComboBox>(form, "comboBoxID");
+            ids.SelectedIndex = 3;
+            // Typed keys reach the list as WM_CHAR messages.
+            foreach (char c in "abc")
+                Ui.Call(ids, "WndProc", Message.Create(ids.Handle, 0x0102, (IntPtr)c, IntPtr.Zero));
+            Assert.Equal("3", ids.Text);
+            Click(form, "buttonErase");
+            Assert.Equal(new[] { "Erase ID = 3 Success", "1" }, new[] { Status(form), Count(form) });
             form.Close();
         }
 

@@ -143,6 +143,7 @@ namespace Camera
             // 
             // cbxWhiteBalance
             // 
+            this.cbxWhiteBalance.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
             this.cbxWhiteBalance.Font = new System.Drawing.Font("Tahoma", 7F, System.Drawing.FontStyle.Regular);
             this.cbxWhiteBalance.Location = new System.Drawing.Point(92, 137);
             this.cbxWhiteBalance.Name = "cbxWhiteBalance";
@@ -151,6 +152,7 @@ namespace Camera
             // 
             // cbxFlipMirror
             // 
+            this.cbxFlipMirror.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
             this.cbxFlipMirror.Font = new System.Drawing.Font("Tahoma", 7F, System.Drawing.FontStyle.Regular);
             this.cbxFlipMirror.Location = new System.Drawing.Point(92, 157);
             this.cbxFlipMirror.Name = "cbxFlipMirror";
@@ -159,6 +161,7 @@ namespace Camera
             // 
             // cbxDigitalEffect
             // 
+            this.cbxDigitalEffect.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
             this.cbxDigitalEffect.Font = new System.Drawing.Font("Tahoma", 7F, System.Drawing.FontStyle.Regular);
             this.cbxDigitalEffect.Location = new System.Drawing.Point(92, 177);
             this.cbxDigitalEffect.Name = "cbxDigitalEffect";
@@ -177,6 +180,7 @@ namespace Camera
             // 
             // cbxFlashLight
             // 
+            this.cbxFlashLight.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
             this.cbxFlashLight.Font = new System.Drawing.Font("Tahoma", 7F, System.Drawing.FontStyle.Regular);
             this.cbxFlashLight.Location = new System.Drawing.Point(188, 226);
             this.cbxFlashLight.Name = "cbxFlashLight";
@@ -209,6 +213,7 @@ namespace Camera
             // 
             // cbxResolution
             // 
+            this.cbxResolution.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
             this.cbxResolution.Font = new System.Drawing.Font("Tahoma", 7F, System.Drawing.FontStyle.Regular);
             this.cbxResolution.Location = new System.Drawing.Point(166, 204);
             this.cbxResolution.Name = "cbxResolution";

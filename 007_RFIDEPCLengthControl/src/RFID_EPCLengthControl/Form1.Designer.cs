@@ -91,6 +91,7 @@ namespace RFID_EPCLengthControl
             // 
             // cbxLength
             // 
+            this.cbxLength.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
             this.cbxLength.Location = new System.Drawing.Point(85, 179);
             this.cbxLength.Name = "cbxLength";
             this.cbxLength.Size = new System.Drawing.Size(90, 23);

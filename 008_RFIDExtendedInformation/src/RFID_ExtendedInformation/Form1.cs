@@ -253,6 +253,7 @@ namespace RFID_ExtendedInformation
             // 
             // cbxCommand
             // 
+            this.cbxCommand.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
             this.cbxCommand.Font = new System.Drawing.Font("Tahoma", 8F, System.Drawing.FontStyle.Regular);
             this.cbxCommand.Location = new System.Drawing.Point(97, 182);
             this.cbxCommand.Name = "cbxCommand";

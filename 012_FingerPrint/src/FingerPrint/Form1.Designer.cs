@@ -157,6 +157,7 @@ namespace FingerPrint
             // 
             // comboBoxID
             // 
+            this.comboBoxID.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
             this.comboBoxID.Location = new System.Drawing.Point(22, 200);
             this.comboBoxID.Name = "comboBoxID";
             this.comboBoxID.Size = new System.Drawing.Size(59, 23);

@@ -125,6 +125,7 @@ namespace RFID_GetEPCValueOfAccessedTag {
 			// 
 			// cbxWordCnt
 			// 
+			this.cbxWordCnt.DropDownStyle = ComboBoxStyle.DropDownList;
 			this.cbxWordCnt.Location = new Point(166, 187);
 			this.cbxWordCnt.Name = "cbxWordCnt";
 			this.cbxWordCnt.Size = new Size(59, 23);
@@ -132,6 +133,7 @@ namespace RFID_GetEPCValueOfAccessedTag {
 			// 
 			// cbxWordPtr
 			// 
+			this.cbxWordPtr.DropDownStyle = ComboBoxStyle.DropDownList;
 			this.cbxWordPtr.Location = new Point(101, 187);
 			this.cbxWordPtr.Name = "cbxWordPtr";
 			this.cbxWordPtr.Size = new Size(59, 23);
@@ -139,6 +141,7 @@ namespace RFID_GetEPCValueOfAccessedTag {
 			// 
 			// cbxMemBank
 			// 
+			this.cbxMemBank.DropDownStyle = ComboBoxStyle.DropDownList;
 			this.cbxMemBank.Location = new Point(10, 187);
 			this.cbxMemBank.Name = "cbxMemBank";
 			this.cbxMemBank.Size = new Size(85, 23);

@@ -171,6 +171,7 @@ namespace RFID_SelectCommands
             // 
             // cbxSession
             // 
+            this.cbxSession.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
             this.cbxSession.Font = new System.Drawing.Font("Tahoma", 8F, System.Drawing.FontStyle.Regular);
             this.cbxSession.Location = new System.Drawing.Point(14, 155);
             this.cbxSession.Name = "cbxSession";
@@ -179,6 +180,7 @@ namespace RFID_SelectCommands
             // 
             // cbxTarget
             // 
+            this.cbxTarget.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
             this.cbxTarget.Font = new System.Drawing.Font("Tahoma", 8F, System.Drawing.FontStyle.Regular);
             this.cbxTarget.Location = new System.Drawing.Point(121, 155);
             this.cbxTarget.Name = "cbxTarget";

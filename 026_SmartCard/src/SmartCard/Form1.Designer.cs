@@ -190,6 +190,7 @@ namespace SmartCard
             // 
             // cmbMode
             // 
+            this.cmbMode.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
             this.cmbMode.Location = new System.Drawing.Point(160, 13);
             this.cmbMode.Name = "cmbMode";
             this.cmbMode.Size = new System.Drawing.Size(78, 23);
@@ -197,6 +198,7 @@ namespace SmartCard
             // 
             // cmbVolt
             // 
+            this.cmbVolt.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
             this.cmbVolt.Location = new System.Drawing.Point(80, 13);
             this.cmbVolt.Name = "cmbVolt";
             this.cmbVolt.Size = new System.Drawing.Size(78, 23);
@@ -204,6 +206,7 @@ namespace SmartCard
             // 
             // cmbSlot
             // 
+            this.cmbSlot.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
             this.cmbSlot.Location = new System.Drawing.Point(1, 13);
             this.cmbSlot.Name = "cmbSlot";
             this.cmbSlot.Size = new System.Drawing.Size(78, 23);

@@ -245,6 +245,7 @@ namespace SystemService
 			// 
 			// cbxKeypadStatus
 			// 
+			this.cbxKeypadStatus.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
 			this.cbxKeypadStatus.Font = new System.Drawing.Font("Tahoma", 8F, System.Drawing.FontStyle.Regular);
 			this.cbxKeypadStatus.Items.Add("Lower case");
 			this.cbxKeypadStatus.Items.Add("Numeric");
@@ -393,6 +394,7 @@ namespace SystemService
 			// 
 			// cbxMode
 			// 
+			this.cbxMode.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
 			this.cbxMode.Font = new System.Drawing.Font("Tahoma", 8F, System.Drawing.FontStyle.Regular);
 			this.cbxMode.Items.Add("On battery powr,");
 			this.cbxMode.Items.Add("On external power,");

@@ -112,6 +112,7 @@ Namespace SystemService_VB
             '
             'cbxKeypadStatus
             '
+            Me.cbxKeypadStatus.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
             Me.cbxKeypadStatus.Font = New System.Drawing.Font("Tahoma", 8.0!, System.Drawing.FontStyle.Regular)
             Me.cbxKeypadStatus.Items.Add("Lower case")
             Me.cbxKeypadStatus.Items.Add("Numeric")
@@ -245,6 +246,7 @@ Namespace SystemService_VB
             '
             'cbxMode
             '
+            Me.cbxMode.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
             Me.cbxMode.Font = New System.Drawing.Font("Tahoma", 8.0!, System.Drawing.FontStyle.Regular)
             Me.cbxMode.Items.Add("On battery powr,")
             Me.cbxMode.Items.Add("On external power,")
