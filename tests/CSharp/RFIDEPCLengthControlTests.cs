@@ -107,5 +107,18 @@ namespace DemoTests
             Assert.Equal("12345678", Text(form, "tbxPassword"));
             form.Close();
         }
+
+        [Fact]
+        public void NoReaderShowsTheOpenFailureAndClearStillClears()
+        {
+            Ui.UseData("nothing");
+            Form1 form = null;
+            Assert.StartsWith("Open : ", Assert.Single(Ui.Answering(() => form = new Form1())));
+            form.Show();
+            Ui.Field<ComboBox>(form, "cbxLength").SelectedIndex = 2;
+            Assert.Empty(Click(form, "btnClear"));
+            Assert.Equal("0", Text(form, "cbxLength"));
+            form.Close();
+        }
     }
 }

@@ -82,13 +82,29 @@ namespace DemoTests
         }
 
         [Fact]
-        public void NoReaderShowsTheOpenFailure()
+        public void NoReaderShowsTheOpenFailureAndAccessDoesNothing()
         {
             Ui.UseData("nothing");
             Form1 form = null;
             List<string> boxes = Ui.Answering(() => form = new Form1());
             Assert.Single(boxes);
             Assert.StartsWith("Open : ", boxes[0]);
+            form.Show();
+            Ui.Field<Button>(form, "btnAccess").PerformClick();
+            Assert.Empty(Lines(form));
+            form.Close();
+        }
+
+        [Fact]
+        public void AFailedAsynchronousReadLeavesTheButtonReadyForTheNext()
+        {
+            Form1 form = Open("uhf");
+            Read(form, 0, false, false);
+            Assert.Equal(new[] { "ReadMemBank : RFID_ERROR_WRONG_PASSWORD" }, Lines(form));
+            Assert.Equal("Access(Read)", Ui.Field<Button>(form, "btnAccess").Text);
+            Read(form, 1, false, false);
+            Assert.True(Ui.WaitFor(() => Lines(form).Count == 2));
+            Assert.Equal("AccessedData : 11112222", Lines(form)[1]);
             form.Close();
         }
     }

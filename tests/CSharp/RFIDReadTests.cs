@@ -76,5 +76,19 @@ namespace DemoTests
             Assert.StartsWith("ReadMemBank : ", Lines(form)[0]);
             Close(form);
         }
+
+        [Fact]
+        public void AFailedCallbackReadIsListedAndTheNextBankAndClickGoOn()
+        {
+            Form1 form = Open("uhf");
+            Ui.Field<NumericUpDown>(form, "nudEpcCount").Value = 8;
+            Ui.Field<Button>(form, "btnAsynchronousRead").PerformClick();
+            Assert.True(Ui.WaitFor(() => Lines(form).Count == 3 && !Form1.isRunning));
+            Assert.StartsWith("ReadMemBank : ", Lines(form)[1]);
+            Assert.Equal("async data : 0102030405060708", Lines(form)[2]);
+            Ui.Field<Button>(form, "btnAsynchronousRead").PerformClick();
+            Assert.True(Ui.WaitFor(() => Lines(form).Count == 6 && !Form1.isRunning));
+            Close(form);
+        }
     }
 }

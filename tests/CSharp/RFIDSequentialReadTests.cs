@@ -58,5 +58,21 @@ namespace DemoTests
             Assert.All(Lines(form), line => Assert.StartsWith("ReadMemBank : ", line));
             form.Close();
         }
+
+        [Fact]
+        public void AFailedAsynchronousReadIsListedAndTheNextBankAndClickGoOn()
+        {
+            Form1 form = Open("uhf");
+            Ui.Field<NumericUpDown>(form, "nudEpcCount").Value = 8;
+            // Each click clears the list and reads again.
+            for (int click = 0; click < 2; click++)
+            {
+                Ui.Field<Button>(form, "btnAsynchronousRead").PerformClick();
+                Assert.True(Ui.WaitFor(() => Lines(form).Count == 3 && !Form1.isRunning));
+                Assert.StartsWith("ReadMemBank : ", Lines(form)[1]);
+                Assert.Equal("async data : 0102030405060708", Lines(form)[2]);
+            }
+            form.Close();
+        }
     }
 }

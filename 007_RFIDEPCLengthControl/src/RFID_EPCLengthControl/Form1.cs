@@ -55,12 +55,13 @@ namespace RFID_EPCLengthControl
             }
             cbxLength.SelectedIndex = 0;
 
+            Tags = new ArrayList();
             rfid = new NRfidApi.RfidApi();
             result = rfid.PowerOn();
             if (result != RFID_RESULT.RFID_ERROR_SUCCESS)
             {
                 MessageBox.Show("PowerOn : " + result.ToString());
-                // Returning here leaves Tags null and no callback set.
+                // Returning here leaves no callback set.
                 return;
             }
 
@@ -74,8 +75,6 @@ namespace RFID_EPCLengthControl
             }
 
             rfid.SetCallback(new RfidCallbackProc(this.rfidCallbackProc));
-
-            Tags = new ArrayList();
         }
 
         private void Form1_Closing(object sender, System.ComponentModel.CancelEventArgs e)

@@ -223,8 +223,8 @@ namespace RFID_Read
 		
 		/// <summary>
 		/// Worker for the callback mode: reads each checked bank in turn, TID then EPC then USER,
-		/// and blocks on eventDone until the callback reports a result. If ReadMemBank fails and no
-		/// callback follows, WaitOne blocks for good and isRunning stays true.
+		/// and blocks on eventDone until the callback reports a result; a bank whose ReadMemBank
+		/// fails is listed and not waited for.
 		/// </summary>
 		public void asyncReadWaitCallbackProc(Object obj)
 		{
@@ -249,7 +249,8 @@ namespace RFID_Read
 				if(result != RFID_RESULT.RFID_API_SUCCESS)
 					this.BeginInvoke(new delegateAddString(AddString), new object[]{"ReadMemBank : " + result.ToString()});
 
-				eventDone.WaitOne();
+				if(result == RFID_RESULT.RFID_API_SUCCESS)
+					eventDone.WaitOne();
 	
 				// Yields the rest of the time slice before the next bank is read.
 				Thread.Sleep(0);
@@ -264,7 +265,8 @@ namespace RFID_Read
 				if(result != RFID_RESULT.RFID_API_SUCCESS)
 					this.BeginInvoke(new delegateAddString(AddString), new object[]{"ReadMemBank : " + result.ToString()});
 
-				eventDone.WaitOne();
+				if(result == RFID_RESULT.RFID_API_SUCCESS)
+					eventDone.WaitOne();
 	
 				Thread.Sleep(0);
 			}
@@ -281,7 +283,8 @@ namespace RFID_Read
 				//
 				// WaitOne
 				//
-				eventDone.WaitOne();
+				if(result == RFID_RESULT.RFID_API_SUCCESS)
+					eventDone.WaitOne();
 			}
 
 			// The event is closed and cleared so the next run creates a fresh one and stray

@@ -30,6 +30,7 @@ namespace RFID_GetEPCValueOfAccessedTag {
 			if (result != RFID_RESULT.RFID_RESULT_SUCCESS)
 			{
 				MessageBox.Show("PowerOn : " + result.ToString());
+				rfid = null;
 				return;
 			}
 			result = rfid.Open();
@@ -37,10 +38,11 @@ namespace RFID_GetEPCValueOfAccessedTag {
 			{
 				rfid.PowerOff();
 				MessageBox.Show("Open : " + result.ToString());
+				rfid = null;
 				return;
 			}
 			// The callback is registered only once the reader is powered on and opened; if either
-			// step fails the lists stay empty.
+			// step fails rfid is null and the lists stay empty.
 			rfid.SetCallback(rfidCallbackProc);
 			cbxMemBank.Items.Add("RESERVED");
 			cbxMemBank.Items.Add("EPC");
@@ -168,6 +170,7 @@ namespace RFID_GetEPCValueOfAccessedTag {
 					{
 						Utils.PlaySound(@"\Windows\Fail.wav");
 						AddString("ReadMemBank : " + result.ToString());
+						btnAccess.Text = "Access(Read)";
 					}
 				}
 				else

@@ -225,9 +225,9 @@ namespace RFID_Read
 				if (ret != RFID_RESULT.RFID_API_SUCCESS) {
 					BeginInvoke(new delegateAddString(AddString), new object[] { "ReadMemBank : " + ret.ToString() });
 				}
-				// This waits even when ReadMemBank has failed. It returns only when an async-read
-				// callback arrives, because the wait has no timeout.
-				eventDone.WaitOne();
+				// Only a read that started brings an async-read callback to wait for.
+				if (ret == RFID_RESULT.RFID_API_SUCCESS)
+					eventDone.WaitOne();
 				// Sleep(0) gives up the time slice before the next bank is requested.
 				Thread.Sleep(0);
 			}
@@ -236,7 +236,8 @@ namespace RFID_Read
 				if (ret != RFID_RESULT.RFID_API_SUCCESS) {
 					BeginInvoke(new delegateAddString(AddString), new object[] { "ReadMemBank : " + ret.ToString() });
 				}
-				eventDone.WaitOne();
+				if (ret == RFID_RESULT.RFID_API_SUCCESS)
+					eventDone.WaitOne();
 				Thread.Sleep(0);
 			}
 			if (UserChecked) {
@@ -244,7 +245,8 @@ namespace RFID_Read
 				if (ret != RFID_RESULT.RFID_API_SUCCESS) {
 					BeginInvoke(new delegateAddString(AddString), new object[] { "ReadMemBank : " + ret.ToString() });
 				}
-				eventDone.WaitOne();
+				if (ret == RFID_RESULT.RFID_API_SUCCESS)
+					eventDone.WaitOne();
 			}
 
 			if (eventDone != null) {
