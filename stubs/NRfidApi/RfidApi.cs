@@ -2,8 +2,10 @@
 // in this repository. The reader's settings come from uhf-reader.txt in the device data folder
 // (no file: the unit has no reader, Open fails) and the tags in its field from uhf-tags.txt.
 // An inventory reports every tag in the field each round by a data callback (hex PC+EPC) until
-// Stop or the operation time ends it with the event "Multi Read Stop". Callbacks run on the
-// SynchronizationContext of the thread that called SetCallback; none arrives after Close.
+// Stop or the operation time ends it with the event "Multi Read Stop". An asynchronous memory read
+// that finds no tag waits the same way, but its operation time ends it with an async-read callback
+// "Multi Read Stop". Callbacks run on the SynchronizationContext of the thread that called
+// SetCallback; none arrives after Close.
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;
@@ -304,7 +306,7 @@ namespace NRfidApi
                         if (seconds == 0 || watch.Elapsed.TotalSeconds < seconds) continue;
                         running = false;
                     }
-                    Raise(RFID_CALLBACK_TYPE.RFID_EVENT_CALLBACK, "Multi Read Stop", myRun);
+                    Raise(inventory ? RFID_CALLBACK_TYPE.RFID_EVENT_CALLBACK : RFID_CALLBACK_TYPE.RFID_CALLBACK_ASYNC_READ, "Multi Read Stop", myRun);
                     return;
                 }
             });
@@ -381,7 +383,8 @@ namespace NRfidApi
         }
 
         /// <summary>Sync: fills the buffer. Async: the data comes by one callback, then "OK";
-        /// with no tag in the field the read waits until Stop or the operation time.</summary>
+        /// with no tag in the field the read waits until Stop (event "Multi Read Stop") or the
+        /// operation time (async-read callback "Multi Read Stop").</summary>
         RFID_RESULT Read(bool sync, MEM_BANK bank, uint wordPtr, uint wordCount, string password, Predicate<Tag> match, string buffer)
         {
             Tag tag;

@@ -45,6 +45,17 @@ namespace DemoTests
         }
 
         [Fact]
+        public void AsynchronousReadOfAnEmptyFieldGoesOnWhenTheOperationTimeEnds()
+        {
+            Form1 form = Open("uhf-empty");
+            Ui.Field<NumericUpDown>(form, "nudOperationTime").Value = 1;
+            Ui.Field<Button>(form, "btnAsynchronousRead").PerformClick();
+            Assert.True(Ui.WaitFor(() => Lines(form).Count == 3 && !Form1.isRunning, 8000));
+            Assert.All(Lines(form), line => Assert.Equal("async data : Multi Read Stop", line));
+            form.Close();
+        }
+
+        [Fact]
         public void NoReaderShowsTheOpenFailureAndReadsNothing()
         {
             Ui.UseData("nothing");
