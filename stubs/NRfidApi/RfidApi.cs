@@ -4,8 +4,8 @@
 // An inventory reports every tag in the field each round by a data callback (hex PC+EPC) until
 // Stop or the operation time ends it with the event "Multi Read Stop". An asynchronous memory read
 // that finds no tag waits the same way, but its operation time ends it with an async-read callback
-// "Multi Read Stop". Callbacks run on the SynchronizationContext of the thread that called
-// SetCallback; none arrives after Close.
+// "Multi Read Stop". A read or write checks the lock of every field its words cover. Callbacks run
+// on the SynchronizationContext of the thread that called SetCallback; none arrives after Close.
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;
@@ -388,7 +388,7 @@ namespace NRfidApi
         RFID_RESULT Read(bool sync, MEM_BANK bank, uint wordPtr, uint wordCount, string password, Predicate<Tag> match, string buffer)
         {
             Tag tag;
-            string state = bank == MEM_BANK.MEM_BANK_RESERVED ? LockOfFirst(match, Tag.FieldOf(bank, wordPtr)) : "";
+            string state = bank == MEM_BANK.MEM_BANK_RESERVED ? LockOfFirst(match, bank, wordPtr, wordCount) : "";
             RFID_RESULT result = Singulate(match, password, state == "locked" || state == "permalocked", out tag);
             if (result == RFID_RESULT.RFID_ERROR_TIMEOUT && !sync) return Start(RFID_READ_TYPE.INVENTORY, match, false);
             if (result != RFID_RESULT.RFID_API_SUCCESS) return result;
@@ -413,7 +413,7 @@ namespace NRfidApi
             if (data == null || data.Length == 0 || data.Length % 4 != 0 || !IsHex(data)) return RFID_RESULT.RFID_API_INVALID_PARAMETER;
             Tag tag;
             Predicate<Tag> match = MaskOf(mask);
-            string state = LockOfFirst(match, Tag.FieldOf(bank, wordPtr));
+            string state = LockOfFirst(match, bank, wordPtr, (uint)data.Length / 4);
             RFID_RESULT result = Singulate(match, password, state == "locked" || state == "permalocked", out tag);
             if (result != RFID_RESULT.RFID_API_SUCCESS) return result;
             if (state == "permalocked") return RFID_RESULT.RFID_RESULT_FAIL;
@@ -425,11 +425,20 @@ namespace NRfidApi
             return RFID_RESULT.RFID_API_SUCCESS;
         }
 
-        string LockOfFirst(Predicate<Tag> match, string lockField)
+        /// <summary>The strongest lock of the fields that words [wordPtr, wordPtr+count) cover
+        /// (count 0: to the end); a bank's fields are consecutive, so its first and last word tell.</summary>
+        string LockOfFirst(Predicate<Tag> match, MEM_BANK bank, uint wordPtr, uint count)
         {
             if (field == null) return "";
             List<Tag> tags = Matching(match);
-            return tags.Count > 0 ? tags[0].LockOf(lockField) : "";
+            string state = "";
+            if (tags.Count > 0)
+                foreach (uint word in new uint[] { wordPtr, count == 0 ? uint.MaxValue : wordPtr + count - 1 })
+                {
+                    string lockOf = tags[0].LockOf(Tag.FieldOf(bank, word));
+                    if (lockOf == "permalocked" || (lockOf == "locked" && state != "permalocked")) state = lockOf;
+                }
+            return state;
         }
 
         static bool IsHex(string text)

@@ -77,7 +77,10 @@ namespace DemoTests
         {
             Form1 form = Open("uhf");
             Read(form, 0, true, false);
-            Assert.Equal(new[] { "RFID_ERROR_WRONG_PASSWORD" }, Lines(form));
+            Ui.Field<ComboBox>(form, "cbxWordPtr").SelectedIndex = 0;
+            Ui.Field<ComboBox>(form, "cbxWordCnt").SelectedIndex = 3;
+            Ui.Field<Button>(form, "btnAccess").PerformClick();
+            Assert.Equal(new[] { "RFID_ERROR_WRONG_PASSWORD", "RFID_ERROR_WRONG_PASSWORD" }, Lines(form));
             form.Close();
         }
 
