@@ -1,6 +1,7 @@
 /* Stand-in for the 13.56 MHz RFID reader library CRfid1356Api.dll, built as libCRfid1356Api.so:
- * the functions 020_NRfid1356Api imports that its callers use, written from those callers. The
- * reader and the cards on it come from hf-cards.txt in the device data folder, read again at Open
+ * the functions 020_NRfid1356Api imports that its callers use, and the APDU and Ultralight ones its
+ * public methods wrap, written from those callers. The reader and the cards on it (MIFARE,
+ * Ultralight, ISO-15693) come from hf-cards.txt in the device data folder, read again at Open
  * when that folder changed; writes, locks and loaded keys stay in memory for the life of the
  * process. Strings arrive as UTF-16 (CharSet.Unicode); a buffer the caller passes to be filled
  * gets NUL-terminated UTF-16 text, shorter than the buffer that caller makes. */
@@ -14,7 +15,7 @@
 #include <strings.h>
 
 enum { SUCCESS = 0, INVALID_ARGS = 1, NOT_OPEND = 5, FAILURE = 6 };
-enum { MF_BLOCKS = 64, TAG_BLOCKS = 256, MAX_APDU = 16, TEXT = 256 };
+enum { MF_BLOCKS = 64, TAG_BLOCKS = 256, MAX_APDU = 16, TEXT = 256, UL_PAGES = 16 };
 
 static int opened, append;
 static char folder[PATH_MAX + 1], firmware[64];
@@ -28,6 +29,12 @@ static struct {
     char cmd[MAX_APDU][TEXT], reply[MAX_APDU][64];
     int apdus;
 } mf;
+
+static struct {
+    int present;
+    char uid[TEXT];
+    unsigned char page[UL_PAGES][4];
+} ul;
 
 static struct {
     int present, blocks, afi, dsfid, afiLocked, dsfidLocked;
@@ -106,6 +113,7 @@ static void load(const char *dir)
 
     memset(&mf, 0, sizeof mf);
     memset(&tag, 0, sizeof tag);
+    memset(&ul, 0, sizeof ul);
     firmware[0] = 0;
     append = 0;
     snprintf(path, sizeof path, "%s/hf-cards.txt", dir);
@@ -130,6 +138,11 @@ static void load(const char *dir)
             memcpy(mf.block[k], v, 16);
         else if (!strcmp(a, "mifare") && !strcmp(b, "apdu") && n == 4 && mf.apdus < MAX_APDU)
             snprintf(mf.cmd[mf.apdus], TEXT, "%s", c), snprintf(mf.reply[mf.apdus++], 64, "%.62s", d);
+        else if (!strcmp(a, "ultralight") && !strcmp(b, "uid") && n == 3)
+            ul.present = 1, snprintf(ul.uid, TEXT, "%s", c);
+        else if (!strcmp(a, "ultralight") && !strcmp(b, "page") && n == 4 && hex(d, v, 4) == 4
+                 && (k = (int)strtol(c, NULL, 16)) < UL_PAGES)
+            memcpy(ul.page[k], v, 4);
         else if (!strcmp(a, "iso15693") && !strcmp(b, "uid") && n == 3)
             tag.present = 1, snprintf(tag.uid, TEXT, "%s", c);
         else if (!strcmp(a, "iso15693") && !strcmp(b, "blocks") && n == 3)
@@ -309,6 +322,48 @@ int Rfid1356Iso14443APDU_Hx(const uint16_t *send, uint16_t *result)
     for (i = 0; i < mf.apdus && strcasecmp(mf.cmd[i], s); i++)
         ;
     put(result, i < mf.apdus ? mf.reply[i] : "6D00", 64);
+    return SUCCESS;
+}
+
+/* The standard APDU entry: answered as the Hx one, from the card's lines. */
+int Rfid1356Iso14443APDU(const uint16_t *send, uint16_t *result)
+{
+    return Rfid1356Iso14443APDU_Hx(send, result);
+}
+
+/* The Ultralight card whose UID is tagNum: its page number, or -1 with *ret set. */
+static int ulPage(const uint16_t *tagNum, const uint16_t *page, int *ret)
+{
+    char u[TEXT];
+    int p = number(page);
+    *ret = !opened ? NOT_OPEND : p < 0 || !text(tagNum, u) ? INVALID_ARGS : FAILURE;
+    if (*ret == FAILURE && ul.present && !strcasecmp(u, ul.uid) && p < UL_PAGES) *ret = SUCCESS;
+    return *ret == SUCCESS ? p : -1;
+}
+
+/* Reads count pages (hex) from page on: 8 hex digits a page. */
+int Rfid1356MifareUltraReadBlock(const uint16_t *tagNum, const uint16_t *page, const uint16_t *count, uint16_t *data)
+{
+    char s[UL_PAGES * 8 + 1];
+    int ret, p = ulPage(tagNum, page, &ret), n = number(count), i;
+    if (p < 0) return ret;
+    if (n < 1) return INVALID_ARGS;
+    if (p + n > UL_PAGES) return FAILURE;
+    for (i = 0; i < n; i++) tohex(ul.page[p + i], 4, s + 8 * i);
+    put(data, s, 2048);
+    return SUCCESS;
+}
+
+/* Writes one page (8 hex digits); pages 00 and 01 (the UID) are read-only. */
+int Rfid1356MifareUltraWriteBlock(const uint16_t *tagNum, const uint16_t *page, const uint16_t *data)
+{
+    char s[TEXT];
+    unsigned char v[4];
+    int ret, p = ulPage(tagNum, page, &ret);
+    if (p < 0) return ret;
+    if (!text(data, s) || hex(s, v, 4) != 4) return INVALID_ARGS;
+    if (p < 2) return FAILURE;
+    memcpy(ul.page[p], v, 4);
     return SUCCESS;
 }
 

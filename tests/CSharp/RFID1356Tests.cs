@@ -167,6 +167,22 @@ namespace DemoTests
         }
 
         [Fact]
+        public void LibraryApduAndUltralightCallsAnswerFromTheCards()
+        {
+            Ui.UseData("rfid1356");
+            NRfid1356Api.Rfid1356Api rfid = new NRfid1356Api.Rfid1356Api();
+            string reply = new string('\0', 64), pages = new string('\0', 64);
+            Assert.Equal(HF_RESULT.HF_RESULT_SUCCESS, rfid.Open());
+            Assert.Equal(HF_RESULT.HF_RESULT_SUCCESS, rfid.Iso14443APDU("00A4040000", reply));
+            Assert.Equal(HF_RESULT.HF_RESULT_SUCCESS, rfid.MifareUltraWriteBlock("04112233445566", "05", "CAFEBABE"));
+            Assert.Equal(HF_RESULT.HF_RESULT_SUCCESS, rfid.MifareUltraReadBlock("04112233445566", "04", "02", pages));
+            Assert.Equal(HF_RESULT.HF_RESULT_FAILURE, rfid.MifareUltraReadBlock("11223344", "04", "01", pages));
+            rfid.Close();
+            Assert.StartsWith("6F009000\0", reply);
+            Assert.StartsWith("01020304CAFEBABE\0", pages);
+        }
+
+        [Fact]
         public void Iso15693ScreenReadsWritesAndLocksBlocks()
         {
             Open();
