@@ -1,6 +1,7 @@
 // Stand-in for the device's barcode scanner API (NBarcodeApi), written from its callers in this
 // repository. The barcodes in front of the scanner come from barcodes.txt in the device data
 // folder: Start (the trigger) reads the next one and runs the callback on the caller's UI thread.
+// The raw data of a barcode is the UTF-8 bytes of its text (the file is read as UTF-8).
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;
@@ -100,7 +101,7 @@ namespace NBarcodeApi
 
         public BARCODE_RESULT GetBarcodeRawData(ref byte[] data, ref int length, ref string typeName, ref string symbologyId)
         {
-            byte[] raw = Encoding.ASCII.GetBytes(lastData);
+            byte[] raw = Encoding.UTF8.GetBytes(lastData);
             length = Math.Min(raw.Length, data.Length);
             Array.Copy(raw, data, length);
             DeviceData.Fill(ref typeName, lastType);

@@ -47,15 +47,15 @@ namespace DemoTests
         }
 
         [Fact]
-        public void ScanKeyWithRawCheckedShowsHex()
+        public void ScanKeyWithRawCheckedShowsTheUtf8BytesInHex()
         {
-            Form1 form = Open("barcode");
+            Form1 form = Open("barcode-utf8");
             Ui.Field<CheckBox>(form, "chkRaw").Checked = true;
             Ui.Field<CheckBox>(form, "chkVibrator").Checked = false;
             Ui.Call(form, "OnKeyDown", new KeyEventArgs(Keys.F7));
             Ui.Call(form, "OnKeyUp", new KeyEventArgs(Keys.F7));
             Assert.True(Ui.WaitFor(() => List(form).Items.Count == 1));
-            Assert.Equal("41 42 43 ", List(form).Items[0].SubItems[1].Text);
+            Assert.Equal("47 72 C3 BC C3 9F 65 ", List(form).Items[0].SubItems[1].Text);
             form.Close();
         }
 
