@@ -1,9 +1,11 @@
 // Stand-in for the device's system service API (NSysSvcApi), written from its callers in this
 // repository. The modules the unit has come from modules.txt in the device data folder, its
-// settings from settings.txt, and power-button presses from power-button.txt.
+// settings from settings.txt (a setting written goes back to its line there, as the device keeps
+// it), and power-button presses from power-button.txt.
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;
+using System.IO;
 using System.Reflection;
 using System.Threading;
 using DeviceStandIn;
@@ -92,8 +94,8 @@ namespace NSysSvcApi
     {
         public delegate void SleepWakeupNotifyCALLBACK(bool enterSleep);
 
-        /// <summary>The settings of each data folder's unit, read once from settings.txt.</summary>
-        static readonly Dictionary<string, Dictionary<string, string>> units = new Dictionary<string, Dictionary<string, string>>();
+        /// <summary>Guards settings.txt while it is read or written.</summary>
+        static readonly object file = new object();
         /// <summary>The service objects that have sleep/wake notifications on.</summary>
         static readonly List<SysSvcApi> notified = new List<SysSvcApi>();
 
@@ -105,22 +107,18 @@ namespace NSysSvcApi
         {
         }
 
+        /// <summary>The unit's settings as settings.txt holds them now.</summary>
         static Dictionary<string, string> Settings
         {
             get
             {
-                lock (units)
+                lock (file)
                 {
-                    Dictionary<string, string> settings;
-                    if (!units.TryGetValue(DeviceData.Folder, out settings))
+                    Dictionary<string, string> settings = new Dictionary<string, string>();
+                    foreach (string line in DeviceData.Lines("settings.txt"))
                     {
-                        settings = new Dictionary<string, string>();
-                        foreach (string line in DeviceData.Lines("settings.txt"))
-                        {
-                            int eq = line.IndexOf('=');
-                            if (eq > 0) settings[line.Substring(0, eq).Trim()] = line.Substring(eq + 1).Trim();
-                        }
-                        units[DeviceData.Folder] = settings;
+                        int eq = line.IndexOf('=');
+                        if (eq > 0) settings[line.Substring(0, eq).Trim()] = line.Substring(eq + 1).Trim();
                     }
                     return settings;
                 }
@@ -131,18 +129,26 @@ namespace NSysSvcApi
         static SYSSVC_RESULT Read<T>(string name, ref T value)
         {
             string text;
-            lock (units) if (!Settings.TryGetValue(name, out text)) return SYSSVC_RESULT.SYSSVC_ERROR;
+            lock (file) if (!Settings.TryGetValue(name, out text)) return SYSSVC_RESULT.SYSSVC_ERROR;
             value = typeof(T).IsEnum ? (T)Enum.Parse(typeof(T), text) : (T)Convert.ChangeType(text, typeof(T));
             return SYSSVC_RESULT.SUCCESS;
         }
 
-        /// <summary>Writes a setting the unit lists, for the life of the process.</summary>
+        /// <summary>Writes a setting the unit lists into its line of settings.txt; the other
+        /// lines stay as they are.</summary>
         static SYSSVC_RESULT Write(string name, object value)
         {
-            lock (units)
+            lock (file)
             {
                 if (!Settings.ContainsKey(name)) return SYSSVC_RESULT.SYSSVC_ERROR;
-                Settings[name] = value.ToString();
+                string[] lines = File.ReadAllLines(DeviceData.PathOf("settings.txt"));
+                int at = Array.FindLastIndex(lines, delegate(string line)
+                {
+                    int eq = line.IndexOf('=');
+                    return !line.TrimStart().StartsWith("#") && eq > 0 && line.Substring(0, eq).Trim() == name;
+                });
+                lines[at] = name + "=" + value;
+                File.WriteAllLines(DeviceData.PathOf("settings.txt"), lines);
             }
             Trace.WriteLine(name + " " + value);
             return SYSSVC_RESULT.SUCCESS;

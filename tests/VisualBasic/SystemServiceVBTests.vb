@@ -70,6 +70,20 @@ Public Class SystemServiceVBTests
     End Sub
 
     <Fact>
+    Public Sub SettingsWrittenGoBackToTheirLinesOfTheSettingsFile()
+        Dim folder = UseData("system-service")
+        Dim form = Open()
+        Field(Of NumericUpDown)(form, "nudTurnOffDevice").Value = 300
+        Field(Of NumericUpDown)(form, "nudBacklightBrightness").Value = 70
+        form.Close()
+        Dim lines = System.IO.File.ReadAllLines(System.IO.Path.Combine(folder, "settings.txt"))
+        Assert.StartsWith("# <setting>=<value>", lines(0))
+        Assert.Contains("Suspend0=300", lines)
+        Assert.Contains("Brightness0=70", lines)
+        Assert.Contains("Suspend1=900", lines)
+    End Sub
+
+    <Fact>
     Public Sub KeypadStatusIsReadAndWrittenUnderItsOwnName()
         UseData("system-service")
         Dim form = Open()
