@@ -6,8 +6,8 @@ namespace GPS
 {
     /// <summary>
     /// Example: builds the poll message, parses the receiver's CFG-NAV5 reply from the file named
-    /// on the command line (hex bytes, '#' comment lines), sets the Pedestrian platform model and
-    /// switches GPS power on.
+    /// on the command line (hex bytes, '#' comment lines), sets the Pedestrian platform model,
+    /// switches GPS power on and tells whether the Fn key is held.
     /// </summary>
     static class Program
     {
@@ -35,6 +35,7 @@ namespace GPS
             Console.WriteLine("Set Pedestrian: " + BitConverter.ToString(buff, 0, len));
 
             Console.WriteLine("GPS power on: " + _Native.Utils.setGpsPower(true));
+            Console.WriteLine("Fn key down: " + _Native.Utils.isFnKeyDown);
             return 0;
         }
     }

@@ -37,10 +37,13 @@ int PlaySound(const void *sound, void *hModule, int flags)
     return 1;
 }
 
+#include "DeviceData.h"
+
 /* The HAL's common IOCTL (CTL_CODE(FILE_DEVICE_HAL, 0xFC8, METHOD_BUFFERED, FILE_ANY_ACCESS)),
  * whose input is { int command; unsigned in; unsigned out }: command 2 switches the GPS receiver's
- * power (in = 1 on, 0 off), command 0 reads the key hook state into out (no Fn key is held on
- * this desktop). Anything else is refused, as by a HAL without that handler. */
+ * power (in = 1 on, 0 off), command 0 reads the key hook state into out (1 while the Fn key is
+ * held: the FnKey line of settings.txt in the device data folder). Anything else is refused, as
+ * by a HAL without that handler. */
 typedef struct { int32_t ComIoctl; uint32_t dwInBuf; uint32_t dwOutBuf; } COMMONCTL;
 
 static uint32_t gpsPower = 0;
@@ -58,7 +61,7 @@ int KernelIoControl(uint32_t code, void *inBuf, uint32_t inBufSize, void *outBuf
         fprintf(stderr, "GPS power %s\n", gpsPower ? "on" : "off");
         return 1;
     case 0:
-        control->dwOutBuf = 0;
+        control->dwOutBuf = DeviceSetting("FnKey", 0) == 1;
         return 1;
     }
     return 0;

@@ -1,7 +1,9 @@
 extern alias p014;
 
+using System.IO;
 using Xunit;
 using Settings = p014::GPS.NavigationEngineSettings;
+using Utils = p014::_Native.Utils;
 
 namespace DemoTests
 {
@@ -56,6 +58,15 @@ namespace DemoTests
             Assert.Equal(44, len);
             Assert.True(Settings.Parse(buff, len));
             Assert.Equal(Settings.PlatformModel.Sea, Settings.getPlatformModel());
+        }
+
+        [Fact]
+        public void FnKeyIsHeldAsTheUnitSays()
+        {
+            string folder = Ui.UseData("fn-key");
+            Assert.True(Utils.isFnKeyDown);
+            File.WriteAllText(Path.Combine(folder, "settings.txt"), "FnKey=0\n");
+            Assert.False(Utils.isFnKeyDown);
         }
     }
 }
