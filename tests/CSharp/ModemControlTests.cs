@@ -178,11 +178,14 @@ namespace DemoTests
             using (TraceLog trace = new TraceLog())
             {
                 Click(form, "btnConnect");
+                Assert.True(Ui.WaitFor(() => Lines(form, "lbxRasStatus").Contains("RASCS_PortOpened")));
                 Assert.Equal("Cancel", Text(form, "btnDisconnect"));
                 Click(form, "btnDisconnect");
                 Assert.Contains("RasHangUp", trace.Lines);
             }
             Assert.True(Ui.WaitFor(() => Lines(form, "lbxRasStatus").Contains("RASCS_Disconnected") && Ui.Field<Button>(form, "btnPwrUp").Enabled));
+            Ui.WaitFor(() => false, 2000);
+            Assert.DoesNotContain("RASCS_Connected", Lines(form, "lbxRasStatus"));
             Assert.False(Get<bool>(Manager(form), "Connected"));
             Assert.Equal("Disconnect", Text(form, "btnDisconnect"));
             Exit(form);
@@ -197,6 +200,20 @@ namespace DemoTests
             Click(form, "btnDisconnect");
             Assert.True(Ui.WaitFor(() => Lines(form, "lbxRasStatus").Contains("RASCS_Disconnected")));
             Ui.Field<ListBox>(form, "lbxRasStatus").Items.Clear();
+            using (TraceLog trace = new TraceLog())
+            {
+                Connect(form);
+                Assert.Contains(trace.Lines, line => line.StartsWith("RasDial HSDPA-MDM *99***1# "));
+            }
+            Click(form, "btnDisconnect");
+            Exit(form);
+        }
+
+        [Fact]
+        public void AfterARestartTheFirstDialUsesThePhoneNumberSavedInSettings()
+        {
+            fmMain form = Start("modem-phonebook", Apn);
+            PowerUp(form, "Registered, 2G Network");
             using (TraceLog trace = new TraceLog())
             {
                 Connect(form);
