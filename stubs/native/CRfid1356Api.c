@@ -5,13 +5,8 @@
  * when that folder changed; writes, locks and loaded keys stay in memory for the life of the
  * process. Strings arrive as UTF-16 (CharSet.Unicode); a buffer the caller passes to be filled
  * gets NUL-terminated UTF-16 text, shorter than the buffer that caller makes. */
-#define _GNU_SOURCE
-#include <dlfcn.h>
-#include <limits.h>
 #include <stdint.h>
-#include <stdio.h>
-#include <stdlib.h>
-#include <string.h>
+#include "DeviceData.h"
 #include <strings.h>
 
 enum { SUCCESS = 0, INVALID_ARGS = 1, NOT_OPEND = 5, FAILURE = 6 };
@@ -91,19 +86,6 @@ static int number(const uint16_t *s)
     return text(s, t) && hex(t, &b, 1) == 1 ? b : -1;
 }
 
-static void where(char *out)
-{
-    Dl_info info;
-    const char *env = getenv("DEVICE_DATA");
-    if (env && *env) {
-        snprintf(out, PATH_MAX, "%s", env);
-    } else if (dladdr((void *)where, &info) && strrchr(info.dli_fname, '/')) {
-        snprintf(out, PATH_MAX, "%.*s/device-data", (int)(strrchr(info.dli_fname, '/') - info.dli_fname), info.dli_fname);
-    } else {
-        snprintf(out, PATH_MAX, "device-data");
-    }
-}
-
 static void load(const char *dir)
 {
     char path[PATH_MAX + 16], line[1024], a[TEXT], b[TEXT], c[TEXT], d[TEXT], e[TEXT];
@@ -165,7 +147,7 @@ int Rfid1356Open(void)
 {
     char dir[PATH_MAX + 1];
     if (opened) return 4; /* already opened */
-    where(dir);
+    DeviceFolder(dir);
     if (strcmp(dir, folder)) {
         load(dir);
         strcpy(folder, dir);

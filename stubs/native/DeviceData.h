@@ -7,21 +7,29 @@
 #include <stdlib.h>
 #include <string.h>
 
-/* The number on the name=value line of settings.txt there, or fallback without one. */
-static int DeviceSetting(const char *name, int fallback)
+/* The data folder's path into out (PATH_MAX characters). */
+static inline void DeviceFolder(char *out)
 {
     Dl_info info;
-    char path[PATH_MAX + 32], line[256], key[64];
-    const char *dir = getenv("DEVICE_DATA");
+    const char *env = getenv("DEVICE_DATA");
+    if (env && *env) {
+        snprintf(out, PATH_MAX, "%s", env);
+    } else if (dladdr((void *)DeviceFolder, &info) && strrchr(info.dli_fname, '/')) {
+        snprintf(out, PATH_MAX, "%.*s/device-data", (int)(strrchr(info.dli_fname, '/') - info.dli_fname), info.dli_fname);
+    } else {
+        snprintf(out, PATH_MAX, "device-data");
+    }
+}
+
+/* The number on the name=value line of settings.txt there, or fallback without one. */
+static inline int DeviceSetting(const char *name, int fallback)
+{
+    char dir[PATH_MAX], path[PATH_MAX + 16], line[256], key[64];
     int value = fallback, v;
     FILE *f;
 
-    if (dir && *dir)
-        snprintf(path, sizeof path, "%s/settings.txt", dir);
-    else if (dladdr((void *)DeviceSetting, &info) && strrchr(info.dli_fname, '/'))
-        snprintf(path, sizeof path, "%.*s/device-data/settings.txt", (int)(strrchr(info.dli_fname, '/') - info.dli_fname), info.dli_fname);
-    else
-        snprintf(path, sizeof path, "device-data/settings.txt");
+    DeviceFolder(dir);
+    snprintf(path, sizeof path, "%s/settings.txt", dir);
     if (!(f = fopen(path, "r"))) return fallback;
     while (fgets(line, sizeof line, f))
         if (sscanf(line, " %63[^= \t] = %d", key, &v) == 2 && !strcmp(key, name))
