@@ -1,5 +1,6 @@
 extern alias p018;
 
+using System.Reflection;
 using System.Windows.Forms;
 using Xunit;
 using Form1 = p018::MSR.Form1;
@@ -48,6 +49,26 @@ namespace DemoTests
             Assert.Equal("CancelRead", StartCancel(form).Text);
             StartCancel(form).PerformClick();
             Assert.Equal("StartRead", StartCancel(form).Text);
+            form.Close();
+        }
+
+        [Fact]
+        public void SecondStartOpensNoForm()
+        {
+            Form1 form = Open();
+            bool opened = false;
+            // A second form that Main would open is closed again, so its Application.Run returns.
+            Timer guard = new Timer();
+            guard.Interval = 500;
+            guard.Tick += delegate
+            {
+                Form last = Application.OpenForms[Application.OpenForms.Count - 1];
+                if (last != form) { opened = true; last.Close(); }
+            };
+            guard.Start();
+            try { typeof(Form1).Assembly.GetType("MSR.Program").GetMethod("Main", BindingFlags.Static | BindingFlags.NonPublic).Invoke(null, null); }
+            finally { guard.Dispose(); }
+            Assert.False(opened);
             form.Close();
         }
     }
