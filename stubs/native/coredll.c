@@ -1,12 +1,13 @@
 /* Stand-in for the Windows CE core library coredll.dll, built as libcoredll.so: only the
  * functions the parts import, written from their callers in this repository. Windows are the
  * X windows on the program's display (DISPLAY), through libX11 loaded at run time as Mono's
- * WinForms loads it (no display or no libX11: no window is found). There is no sound device. */
+ * WinForms loads it (no display or no libX11: no window is found). The Fn key is held as the
+ * FnKey line of settings.txt in the device data folder says. There is no sound device. */
 #include <stdint.h>
 #include <stddef.h>
 #include <string.h>
 #include <stdio.h>
-#include <dlfcn.h>
+#include "DeviceData.h"
 
 /* The libX11 calls used, in the order of their names below (no X11 headers needed to build). */
 static struct {
@@ -153,8 +154,6 @@ int PlaySound(const void *sound, void *hModule, int flags)
         return wave != NULL && memcmp(wave, "RIFF", 4) == 0 && memcmp(wave + 8, "WAVE", 4) == 0;
     return 1;
 }
-
-#include "DeviceData.h"
 
 /* The HAL's common IOCTL (CTL_CODE(FILE_DEVICE_HAL, 0xFC8, METHOD_BUFFERED, FILE_ANY_ACCESS)),
  * whose input is { int command; unsigned in; unsigned out }: command 2 switches the GPS receiver's
