@@ -129,7 +129,7 @@ namespace NSysSvcApi
         static SYSSVC_RESULT Read<T>(string name, ref T value)
         {
             string text;
-            lock (file) if (!Settings.TryGetValue(name, out text)) return SYSSVC_RESULT.SYSSVC_ERROR;
+            if (!Settings.TryGetValue(name, out text)) return SYSSVC_RESULT.SYSSVC_ERROR;
             value = typeof(T).IsEnum ? (T)Enum.Parse(typeof(T), text) : (T)Convert.ChangeType(text, typeof(T));
             return SYSSVC_RESULT.SUCCESS;
         }

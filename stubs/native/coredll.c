@@ -76,9 +76,8 @@ static void utf8(const void *s, char *out, size_t size)
 /* The window under parent titled title (_NET_WM_NAME, in UTF-8 as Mono's WinForms sets it on
  * each form, else WM_NAME), 0 when none. Titled windows are the programs' top-level windows and
  * their controls are not searched; untitled ones (a window manager's frames) are. */
-static unsigned long find(void *display, unsigned long parent, const char *title)
+static unsigned long find(void *display, unsigned long parent, const unsigned long *names, const char *title)
 {
-    unsigned long names[2] = { x.XInternAtom(display, "_NET_WM_NAME", 0), 39 /* WM_NAME */ };
     unsigned long root, up, *children, type, count, after, found = 0;
     unsigned int childCount, i, j;
     unsigned char *name;
@@ -92,7 +91,7 @@ static unsigned long find(void *display, unsigned long parent, const char *title
                                      &count, &after, &name) == 0 && type != 0)
                 break;
         if (j == 2)
-            found = find(display, children[i], title);
+            found = find(display, children[i], names, title);
         else
         {
             if (count == strlen(title) && memcmp(name, title, count) == 0)
@@ -111,11 +110,14 @@ static unsigned long find(void *display, unsigned long parent, const char *title
 void *FindWindowW(const void *className, const void *windowName)
 {
     void *display = xdisplay();
+    unsigned long names[2];
     char title[1024];
     if (display == NULL || windowName == NULL)
         return NULL;
+    names[0] = x.XInternAtom(display, "_NET_WM_NAME", 0);
+    names[1] = 39; /* WM_NAME */
     utf8(windowName, title, sizeof(title));
-    return (void *)find(display, x.XDefaultRootWindow(display), title);
+    return (void *)find(display, x.XDefaultRootWindow(display), names, title);
 }
 
 intptr_t SendMessage(void *hWnd, unsigned int msg, uintptr_t wParam, intptr_t lParam)
