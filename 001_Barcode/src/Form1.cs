@@ -386,12 +386,13 @@ namespace Barcode
         public void vibratorCallbackProc(object obj)
         {
             // sysSvc is static and set to null on close, so a queued vibration that runs after
-            // shutdown does nothing.
-            if (sysSvc == null) return;
+            // shutdown does nothing; one already running keeps its own reference to switch off.
+            SysSvcApi svc = sysSvc;
+            if (svc == null) return;
             
-            sysSvc.SetVibratorEnable(true);
+            svc.SetVibratorEnable(true);
             Thread.Sleep(250);
-            sysSvc.SetVibratorEnable(false);
+            svc.SetVibratorEnable(false);
         }
 
         public void barcodeCallbackProc()

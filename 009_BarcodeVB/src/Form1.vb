@@ -181,13 +181,14 @@ Partial Public Class Form1
     End Sub
 
     Public Sub vibratorCallbackProc(ByVal obj As Object)
-        If sysSvc Is Nothing Then
+        Dim svc As SysSvcApi = sysSvc
+        If svc Is Nothing Then
             Return
         End If
 
-        sysSvc.SetVibratorEnable(True)
+        svc.SetVibratorEnable(True)
         System.Threading.Thread.Sleep(250)
-        sysSvc.SetVibratorEnable(False)
+        svc.SetVibratorEnable(False)
     End Sub
 
     Public Sub barcodeCallbackProc()

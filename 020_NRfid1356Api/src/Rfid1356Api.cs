@@ -1,5 +1,6 @@
 using System;
 using System.Runtime.InteropServices;
+using System.Text;
 
 
 namespace NRfid1356Api
@@ -62,14 +63,14 @@ namespace NRfid1356Api
 
         //读取射频读写器固件版本号
         [DllImport(sDllName, CharSet = CharSet.Unicode, SetLastError = true, CallingConvention = CallingConvention.StdCall)]
-        internal static extern HF_RESULT Rfid1356ReadFirmwareVersion(string sVersion);
+        internal static extern HF_RESULT Rfid1356ReadFirmwareVersion(StringBuilder sVersion);
 
         //Mifare卡片UID号
         [DllImport(sDllName, CharSet = CharSet.Unicode, SetLastError = true, CallingConvention = CallingConvention.StdCall)]
-        internal static extern HF_RESULT Rfid1356MifareReadUid(string sUid);
+        internal static extern HF_RESULT Rfid1356MifareReadUid(StringBuilder sUid);
         //读取Mifare卡片块
         [DllImport(sDllName, CharSet = CharSet.Unicode, SetLastError = true, CallingConvention = CallingConvention.StdCall)]
-        internal static extern HF_RESULT Rfid1356MifareReadBlock(string sBlock, string sKeyType, string sKeySet, string sReadData);
+        internal static extern HF_RESULT Rfid1356MifareReadBlock(string sBlock, string sKeyType, string sKeySet, StringBuilder sReadData);
         //写入卡片块
         [DllImport(sDllName, CharSet = CharSet.Unicode, SetLastError = true, CallingConvention = CallingConvention.StdCall)]
         internal static extern HF_RESULT Rfid1356MifareWriteBlock(string sBlock, string sKeyType, string sKeySet, string sWriteData);
@@ -85,17 +86,17 @@ namespace NRfid1356Api
 
         //Ultra块读
         [DllImport(sDllName, CharSet = CharSet.Unicode, SetLastError = true, CallingConvention = CallingConvention.StdCall)]
-        internal static extern HF_RESULT Rfid1356MifareUltraReadBlock(string sTagNum, string sBlock, string sReadNum, string sReadData);
+        internal static extern HF_RESULT Rfid1356MifareUltraReadBlock(string sTagNum, string sBlock, string sReadNum, StringBuilder sReadData);
         //Ultra块写
         [DllImport(sDllName, CharSet = CharSet.Unicode, SetLastError = true, CallingConvention = CallingConvention.StdCall)]
         internal static extern HF_RESULT Rfid1356MifareUltraWriteBlock(string sTagNum, string sBlock, string sWriteData);
 
         //ISO15693获取UID
         [DllImport(sDllName, CharSet = CharSet.Unicode, SetLastError = true, CallingConvention = CallingConvention.StdCall)]
-        internal static extern HF_RESULT Rfid1356Iso15693ReadUid(string sUid);
+        internal static extern HF_RESULT Rfid1356Iso15693ReadUid(StringBuilder sUid);
         //ISO15693读取标签块
         [DllImport(sDllName, CharSet = CharSet.Unicode, SetLastError = true, CallingConvention = CallingConvention.StdCall)]
-        internal static extern HF_RESULT Rfid1356Iso15693ReadBlock(string sBlock, string sReadCount, string sReadData);
+        internal static extern HF_RESULT Rfid1356Iso15693ReadBlock(string sBlock, string sReadCount, StringBuilder sReadData);
         //ISO15693写入块数据
         [DllImport(sDllName, CharSet = CharSet.Unicode, SetLastError = true, CallingConvention = CallingConvention.StdCall)]
         internal static extern HF_RESULT Rfid1356Iso15693WriteBlock(string sBlock, string sWriteData);
@@ -105,7 +106,7 @@ namespace NRfid1356Api
 
         //ISO15693读AFI数据
         [DllImport(sDllName, CharSet = CharSet.Unicode, SetLastError = true, CallingConvention = CallingConvention.StdCall)]
-        internal static extern HF_RESULT Rfid1356Iso15693ReadAfi(string sData, string sAfi);
+        internal static extern HF_RESULT Rfid1356Iso15693ReadAfi(StringBuilder sData, StringBuilder sAfi);
         //ISO15693写AFI数据
         [DllImport(sDllName, CharSet = CharSet.Unicode, SetLastError = true, CallingConvention = CallingConvention.StdCall)]
         internal static extern HF_RESULT Rfid1356Iso15693WriteAfi(string sAfi);
@@ -122,11 +123,11 @@ namespace NRfid1356Api
 
         //ISO14443A COS指令--标准
         [DllImport(sDllName, CharSet = CharSet.Unicode, SetLastError = true, CallingConvention = CallingConvention.StdCall)]
-        internal static extern HF_RESULT Rfid1356Iso14443APDU(string SendData, string ResultData);
+        internal static extern HF_RESULT Rfid1356Iso14443APDU(string SendData, StringBuilder ResultData);
 
         //ISO14443A COS指令--Hx
         [DllImport(sDllName, CharSet = CharSet.Unicode, SetLastError = true, CallingConvention = CallingConvention.StdCall)]
-        internal static extern HF_RESULT Rfid1356Iso14443APDU_Hx(string SendData, string ResultData);
+        internal static extern HF_RESULT Rfid1356Iso14443APDU_Hx(string SendData, StringBuilder ResultData);
 
         //追加卡片类型功能状态读取
         [DllImport(sDllName, CharSet = CharSet.Unicode, SetLastError = true, CallingConvention = CallingConvention.StdCall)]
@@ -176,18 +177,18 @@ namespace NRfid1356Api
         }
 
         //读取射频读写器固件版本号
-        public HF_RESULT ReadFirmwareVersion(string sVersion)
+        public HF_RESULT ReadFirmwareVersion(StringBuilder sVersion)
         {
             return Rfid1356ReadFirmwareVersion(sVersion);
         }
 
         //Mifare卡片UID号
-        public HF_RESULT MifareReadUid(string sUid)
+        public HF_RESULT MifareReadUid(StringBuilder sUid)
         {
             return Rfid1356MifareReadUid(sUid);
         }
         //读取Mifare卡片块
-        public HF_RESULT MifareReadBlock(string sBlock, string sKeyType, string sKeySet, string sReadData)
+        public HF_RESULT MifareReadBlock(string sBlock, string sKeyType, string sKeySet, StringBuilder sReadData)
         {
             return Rfid1356MifareReadBlock(sBlock, sKeyType, sKeySet, sReadData);
         }
@@ -217,7 +218,7 @@ namespace NRfid1356Api
         }
 
         //Ultra块读
-        public HF_RESULT MifareUltraReadBlock(string sTagNum, string sBlock, string sReadNum, string sReadData)
+        public HF_RESULT MifareUltraReadBlock(string sTagNum, string sBlock, string sReadNum, StringBuilder sReadData)
         {
             return Rfid1356MifareUltraReadBlock(sTagNum, sBlock, sReadNum, sReadData);
         }
@@ -228,12 +229,12 @@ namespace NRfid1356Api
         }
 
         //ISO15693获取UID
-        public HF_RESULT Iso15693ReadUid(string sUid)
+        public HF_RESULT Iso15693ReadUid(StringBuilder sUid)
         {
             return Rfid1356Iso15693ReadUid(sUid);
         }
         //ISO15693读取标签块
-        public HF_RESULT Iso15693ReadBlock(string sBlock, string sReadCount, string sReadData)
+        public HF_RESULT Iso15693ReadBlock(string sBlock, string sReadCount, StringBuilder sReadData)
         {
             return Rfid1356Iso15693ReadBlock(sBlock, sReadCount, sReadData);
         }
@@ -249,7 +250,7 @@ namespace NRfid1356Api
         }
 
         //ISO15693读AFI数据
-        public HF_RESULT Iso15693ReadAfi(string sData, string sAfi)
+        public HF_RESULT Iso15693ReadAfi(StringBuilder sData, StringBuilder sAfi)
         {
             return Rfid1356Iso15693ReadAfi(sData, sAfi);
         }
@@ -276,7 +277,7 @@ namespace NRfid1356Api
         }
 
         //ISO14443A COS指令--标准
-        public HF_RESULT Iso14443APDU(string SendData, string ResultData)
+        public HF_RESULT Iso14443APDU(string SendData, StringBuilder ResultData)
         {
             // The command and response go through as given, with no checking of length or format
             // here.
@@ -284,7 +285,7 @@ namespace NRfid1356Api
         }
 
         //ISO14443A COS指令--Hx
-        public HF_RESULT Iso14443APDU_Hx(string SendData, string ResultData)
+        public HF_RESULT Iso14443APDU_Hx(string SendData, StringBuilder ResultData)
         {
             // Same shape as Iso14443APDU, but it calls a separate native entry point, so the two
             // are not interchangeable.

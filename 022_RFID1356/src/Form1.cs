@@ -499,16 +499,15 @@ namespace RFID_1356
                 return;
             }
 
-            // The native call writes into this string, so it is pre-filled with 64 NUL characters.
-            // The text before the first NUL is the result; a reply that fills the buffer leaves no
-            // NUL, IndexOf returns -1 and Substring throws.
-            string fwInfo = new String('\x0', 64);
+            // The native call writes into this 64-character buffer; the text before the first NUL
+            // is the result.
+            System.Text.StringBuilder fwInfo = new System.Text.StringBuilder(64);
             string fwVersion = string.Empty;
 
             result = rfid.ReadFirmwareVersion(fwInfo);
             if (result == NRfid1356Api.HF_RESULT.RESULT_SUCCESS)
             {
-                fwVersion = fwInfo.Substring(0, fwInfo.IndexOf('\0'));
+                fwVersion = fwInfo.ToString();
                 AddString(fwVersion);
                 _Native.Utils.PlaySound("\\Windows\\Success.wav");
             }
@@ -571,15 +570,15 @@ namespace RFID_1356
                 return;
             }
 
-            // Same NUL-filled buffer as the firmware read, but 2048 characters long. The UID text
-            // ends at the first NUL.
-            string uid = new String('\x0', 2048);
+            // Same buffer as the firmware read, but 2048 characters long. The UID text ends at the
+            // first NUL.
+            System.Text.StringBuilder uid = new System.Text.StringBuilder(2048);
             string uidString = string.Empty;
 
             result = rfid.MifareReadUid(uid);
             if (result == NRfid1356Api.HF_RESULT.RESULT_SUCCESS)
             {
-                uidString = uid.Substring(0, uid.IndexOf('\0'));
+                uidString = uid.ToString();
                 AddString(uidString);
                 _Native.Utils.PlaySound("\\Windows\\Success.wav");
             }
@@ -606,9 +605,9 @@ namespace RFID_1356
                 return;
             }
 
-            // The block read result is returned through this 2048-character NUL-filled buffer and
-            // cut at the first NUL.
-            string readData = new String('\x0', 2048);
+            // The block read result is returned through this 2048-character buffer and cut at the
+            // first NUL.
+            System.Text.StringBuilder readData = new System.Text.StringBuilder(2048);
             string readString = string.Empty;
 
             string block = cbxBlock.SelectedItem.ToString();
@@ -618,7 +617,7 @@ namespace RFID_1356
             result = rfid.MifareReadBlock(block, keyType, keySet, readData);
             if (result == NRfid1356Api.HF_RESULT.RESULT_SUCCESS)
             {
-                readString = readData.Substring(0, readData.IndexOf('\0'));
+                readString = readData.ToString();
                 AddString(readString);
                 _Native.Utils.PlaySound("\\Windows\\Success.wav");
             }
@@ -677,7 +676,7 @@ namespace RFID_1356
 
             // The APDU reply buffer is only 64 characters, much smaller than the UID and block
             // buffers. The reply is read up to the first NUL.
-            string readData     = new String('\x0', 64);
+            System.Text.StringBuilder readData = new System.Text.StringBuilder(64);
             string readString   = string.Empty;
             string apdu         = tbxWriteData.Text.Trim();
 
@@ -686,7 +685,7 @@ namespace RFID_1356
             result = rfid.Iso14443APDU_Hx(apdu, readData);
             if (result == NRfid1356Api.HF_RESULT.RESULT_SUCCESS)
             {
-                readString = readData.Substring(0, readData.IndexOf('\0'));
+                readString = readData.ToString();
                 AddString(readString);
                 _Native.Utils.PlaySound("\\Windows\\Success.wav");
             }

@@ -336,10 +336,10 @@ namespace RFID_1356
             if (IsReady() == false)
                 return;
 
-            // The native call writes into this NUL-filled buffer; the text ends at the first NUL.
-            string uid = new String('\x0', 2048);
+            // The native call writes into this buffer; the text ends at the first NUL.
+            System.Text.StringBuilder uid = new System.Text.StringBuilder(2048);
             result = Form1.rfid.Iso15693ReadUid(uid);
-            ShowResult("Iso15693ReadUid", uid.Substring(0, uid.IndexOf('\0')));
+            ShowResult("Iso15693ReadUid", uid.ToString());
         }
 
         private void btnReadBlock_Click(object sender, System.EventArgs e)
@@ -347,9 +347,9 @@ namespace RFID_1356
             if (IsReady() == false)
                 return;
 
-            string readData = new String('\x0', 2048);
+            System.Text.StringBuilder readData = new System.Text.StringBuilder(2048);
             result = Form1.rfid.Iso15693ReadBlock(cbxBlock.SelectedItem.ToString(), cbxCount.SelectedItem.ToString(), readData);
-            ShowResult("Iso15693ReadBlock", readData.Substring(0, readData.IndexOf('\0')));
+            ShowResult("Iso15693ReadBlock", readData.ToString());
         }
 
         private void btnWriteBlock_Click(object sender, System.EventArgs e)
@@ -376,10 +376,10 @@ namespace RFID_1356
                 return;
 
             // The tag's DSFID comes back in the first buffer and its AFI in the second.
-            string dsfid = new String('\x0', 64);
-            string afi = new String('\x0', 64);
+            System.Text.StringBuilder dsfid = new System.Text.StringBuilder(64);
+            System.Text.StringBuilder afi = new System.Text.StringBuilder(64);
             result = Form1.rfid.Iso15693ReadAfi(dsfid, afi);
-            ShowResult("Iso15693ReadAfi", "AFI: " + afi.Substring(0, afi.IndexOf('\0')) + ", DSFID: " + dsfid.Substring(0, dsfid.IndexOf('\0')));
+            ShowResult("Iso15693ReadAfi", "AFI: " + afi.ToString() + ", DSFID: " + dsfid.ToString());
         }
 
         private void btnWriteAfi_Click(object sender, System.EventArgs e)

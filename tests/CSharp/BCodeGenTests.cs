@@ -50,6 +50,7 @@ namespace DemoTests
             Assert.True(Labelled(labelled));
             Assert.Equal(new Size(200, 60), labelled.Size);
             Assert.False(Labelled(Run("64", "1234567", "0", "60", "200")));
+            Assert.False(Labelled(Run("64", "1234567", "0")));
         }
 
         [Fact]

@@ -2,6 +2,7 @@ extern alias p022;
 
 using System;
 using System.Collections.Generic;
+using System.Text;
 using System.Windows.Forms;
 using Xunit;
 using Form1 = p022::RFID_1356.Form1;
@@ -171,15 +172,15 @@ namespace DemoTests
         {
             Ui.UseData("rfid1356");
             NRfid1356Api.Rfid1356Api rfid = new NRfid1356Api.Rfid1356Api();
-            string reply = new string('\0', 64), pages = new string('\0', 64);
+            StringBuilder reply = new StringBuilder(64), pages = new StringBuilder(64);
             Assert.Equal(HF_RESULT.HF_RESULT_SUCCESS, rfid.Open());
             Assert.Equal(HF_RESULT.HF_RESULT_SUCCESS, rfid.Iso14443APDU("00A4040000", reply));
             Assert.Equal(HF_RESULT.HF_RESULT_SUCCESS, rfid.MifareUltraWriteBlock("04112233445566", "05", "CAFEBABE"));
             Assert.Equal(HF_RESULT.HF_RESULT_SUCCESS, rfid.MifareUltraReadBlock("04112233445566", "04", "02", pages));
             Assert.Equal(HF_RESULT.HF_RESULT_FAILURE, rfid.MifareUltraReadBlock("11223344", "04", "01", pages));
             rfid.Close();
-            Assert.StartsWith("6F009000\0", reply);
-            Assert.StartsWith("01020304CAFEBABE\0", pages);
+            Assert.Equal("6F009000", reply.ToString());
+            Assert.Equal("01020304CAFEBABE", pages.ToString());
         }
 
         [Fact]

@@ -78,9 +78,10 @@ namespace FingerPrint
                     this.result = fingerPrint.GetFirmwareVersion(ref version);
                     if(this.result != NFingerPrintApi.FPR_RESULT.FPR_OK)
                     {
-                        // The reader is closed here, but fingerPrint is not set to null, so the
-                        // handlers still pass their null checks and call into a closed reader.
+                        // The reader is closed and fingerPrint set to null, so the handlers and
+                        // Closing leave the closed reader alone.
                         fingerPrint.Close();
+                        fingerPrint = null;
                         MessageBox.Show("GetFirmwareVersion : " + this.result.ToString());
                     }
                     else
@@ -93,6 +94,7 @@ namespace FingerPrint
                         if (this.result != NFingerPrintApi.FPR_RESULT.FPR_OK)
                         {
                             fingerPrint.Close();
+                            fingerPrint = null;
                             MessageBox.Show("GetIdCount : " + this.result.ToString());
                         }
                         else
@@ -139,16 +141,15 @@ namespace FingerPrint
         }
 
         /// <summary>
-        /// The return code from GetIdCount is ignored. On failure the box shows 0, the starting
-        /// value of count.
+        /// On a failed GetIdCount the box is cleared rather than showing a count it did not read.
         /// </summary>
         public void RefreshIDCount()
         {
             if (fingerPrint == null) return;
 
             byte count = 0;
-            this.fingerPrint.GetIdCount(ref count);
-            this.textBoxIdCount.Text = string.Format("{0:D}", count);
+            NFingerPrintApi.FPR_RESULT countResult = this.fingerPrint.GetIdCount(ref count);
+            this.textBoxIdCount.Text = countResult == NFingerPrintApi.FPR_RESULT.FPR_OK ? string.Format("{0:D}", count) : "";
         }
 
         private void timer_Registrion_Tick(object sender, EventArgs e)
@@ -164,8 +165,7 @@ namespace FingerPrint
             if (this.result != NFingerPrintApi.FPR_RESULT.FPR_OK) return;
 
             // The handler is unhooked here because buttonRegist_Click adds it again on every
-            // start. If it were left attached, each later start would add one more handler call
-            // per tick.
+            // start.
             this.timer_Registrion.Tick -= new EventHandler(timer_Registrion_Tick);
             timer_Registrion.Enabled = false;
             // A byte is never negative, so only the upper bound has any effect. IDs outside 0 to 9
@@ -202,8 +202,9 @@ namespace FingerPrint
             {
                 SetStatusText("Wait...");
                 this.timer_Registrion.Interval = 250;
-                // A click while a registration is pending adds a second subscription, because only
-                // a completed result removes one.
+                // Unhooked first, so a click while a registration is pending or after a Cancel
+                // leaves one subscription.
+                this.timer_Registrion.Tick -= new EventHandler(timer_Registrion_Tick);
                 this.timer_Registrion.Tick += new EventHandler(timer_Registrion_Tick);
                 this.timer_Registrion.Enabled = true;
             }
@@ -293,14 +294,15 @@ namespace FingerPrint
             {
                 SetStatusText("Wait...");
                 this.timer_Authentication.Interval = 250;
+                this.timer_Authentication.Tick -= new EventHandler(timer_Authentication_Tick);
                 this.timer_Authentication.Tick += new EventHandler(timer_Authentication_Tick);
                 this.timer_Authentication.Enabled = true;
             }
         }
 
         /// <summary>
-        /// Only the polling is stopped here. The Tick handlers stay subscribed, so the next start
-        /// adds another subscription to each timer.
+        /// Only the polling is stopped here. The Tick handlers stay subscribed; the next start
+        /// unhooks them before it hooks them again.
         /// </summary>
         private void buttonCancel_Click(object sender, EventArgs e)
         {

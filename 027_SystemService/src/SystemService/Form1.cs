@@ -499,19 +499,19 @@ namespace SystemService
 
 			// get suspend timeout value.
 			ushort timeout						= 0;
-			// On failure a message is shown, but the spinner is still set to whatever timeout
-			// holds.
+			// On failure a message is shown and the spinner keeps its value, so its change handler
+			// writes nothing that was not read.
 			result								= sysService.SuspendReadTimeoutValue(mode, ref timeout);
 			if(result != SYSSVC_RESULT.SUCCESS)	MessageBox.Show("SuspendReadTimeoutValue : " + result.ToString());
 			// The turn-off-device spinner's maximum is 1800, so a larger timeout throws here.
-			nudTurnOffDevice.Value				= timeout;
+			if(result == SYSSVC_RESULT.SUCCESS)	nudTurnOffDevice.Value	= timeout;
 			Debug.WriteLine(string.Format("SuspendReadTimeoutValue mode:{0}, value:{1}", mode, timeout));
 
 			// get timeout value of backlight.
 			result								= sysService.BacklightReadTimeoutValue(mode, ref timeout);
 			if(result != SYSSVC_RESULT.SUCCESS)	MessageBox.Show("BacklightReadTimeoutValue : " + result.ToString());
 			// The backlight spinner's maximum is 600, so a larger timeout throws here.
-			nudTurnOffBacklight.Value			= timeout;
+			if(result == SYSSVC_RESULT.SUCCESS)	nudTurnOffBacklight.Value	= timeout;
 			Debug.WriteLine(string.Format("BacklightReadTimeoutValue mode:{0}, value:{1}", mode, timeout));
 
 			// get brightness value of backlight.
@@ -519,7 +519,7 @@ namespace SystemService
 			if(result != SYSSVC_RESULT.SUCCESS)	MessageBox.Show("BacklightReadBrightness : " + result.ToString());
 			// The brightness spinner keeps the default maximum of 100, which matches the 0~100
 			// label.
-			nudBacklightBrightness.Value		= timeout;
+			if(result == SYSSVC_RESULT.SUCCESS)	nudBacklightBrightness.Value	= timeout;
 			Debug.WriteLine(string.Format("BacklightReadBrightness mode:{0}, value:{1}", mode, timeout));
 		}
 

@@ -128,21 +128,21 @@ Namespace SystemService_VB
 			If result <> SYSSVC_RESULT.SYSSVC_NO_ERROR Then
 				MessageBox.Show("SuspendReadTimeoutValue : " + result.ToString())
 			End If
-			nudTurnOffDevice.Value = value
+			If result = SYSSVC_RESULT.SYSSVC_NO_ERROR Then nudTurnOffDevice.Value = value
 			Debug.WriteLine(String.Format("SuspendReadTimeoutValue mode:{0}, value:{1}", mode, value))
 
 			result = sysService.BacklightReadTimeoutValue(mode, value)
 			If result <> SYSSVC_RESULT.SYSSVC_NO_ERROR Then
 				MessageBox.Show("BacklightReadTimeoutValue : " + result.ToString())
 			End If
-			nudTurnOffBacklight.Value = value
+			If result = SYSSVC_RESULT.SYSSVC_NO_ERROR Then nudTurnOffBacklight.Value = value
 			Debug.WriteLine(String.Format("BacklightReadTimeoutValue mode:{0}, value:{1}", mode, value))
 
 			result = sysService.BacklightReadBrightness(mode, value)
 			If result <> SYSSVC_RESULT.SYSSVC_NO_ERROR Then
 				MessageBox.Show("BacklightReadBrightness : " + result.ToString())
 			End If
-			nudBacklightBrightness.Value = value
+			If result = SYSSVC_RESULT.SYSSVC_NO_ERROR Then nudBacklightBrightness.Value = value
 			Debug.WriteLine(String.Format("BacklightReadBrightness mode:{0}, value:{1}", mode, value))
 		End Sub
 
