@@ -206,7 +206,7 @@ namespace Modem
         private void msgWnd_OnWndMsg(int nMessage, IntPtr wParam, IntPtr lParam)
         {
             // Only this message number carries RAS connection state; any other message is ignored.
-            // wParam holds the state value.
+            // wParam holds the state value, lParam a non-zero error when the dial failed at it.
             if (nMessage == 52429)
             {
                 RAS.RasConnState connState = (RAS.RasConnState)(uint)wParam.ToInt32();
@@ -216,13 +216,13 @@ namespace Modem
                     this.isConnected = true;
                     EnableControls(true);
                 }
-                else if (connState == RAS.RasConnState.RASCS_Disconnected)
+                else if (connState == RAS.RasConnState.RASCS_Disconnected || lParam != IntPtr.Zero)
                 {
                     this.isConnected = false;
                     EnableControls(true);
 
-                    // On disconnect the handle is released and cleared, so later hang-up or close
-                    // steps do not reuse it.
+                    // On disconnect or a dial error the handle is released and cleared, so later
+                    // hang-up or close steps do not reuse it.
                     RAS.RasHangUp(this.pRasConn);
                     this.pRasConn = IntPtr.Zero;
                 }
@@ -398,11 +398,13 @@ namespace Modem
 
                 // The command takes 18 characters plus the APN. Each character goes into every
                 // second byte from offset 22, with the byte between left zero. So the command must
-                // fit in 41 characters, which limits the APN to 23. For example, APN "a.b" gives a
-                // 21-character command in bytes 22 to 62.
+                // fit in 41 characters, which limits the APN to 23; a longer one is refused. For
+                // example, APN "a.b" gives a 21-character command in bytes 22 to 62.
                 str = string.Format("+CGDCONT=1,\"IP\",\"{0}\"", APN);
 
                 int j = 22;
+                if (APN.Length != 0 && j + 2 * (str.Length - 1) >= buf.Length)
+                    return RAS.RASError.ERROR_UNKNOWN;
 
                 // An empty APN writes no command at all, rather than a command with empty quotes.
                 if (APN.Length != 0)
@@ -501,8 +503,16 @@ namespace Modem
             str = string.Format("+CGDCONT=1,\"IP\",\"{0}\"", APN);
 
             // Everything from offset 22 on is cleared first, so a shorter new APN leaves no tail
-            // of the old command. Bytes before 22 keep what was read back.
+            // of the old command. Bytes before 22 keep what was read back. A command that would
+            // run past the buffer (an APN over 23 characters) is refused, as in CreateRasEntryName.
             int i = 22;
+            if (APN.Length != 0 && i + 2 * (str.Length - 1) >= buf.Length)
+            {
+                AddString("modifyAPN : APN too long");
+
+                return bRet;
+            }
+
             for (int j = i; j < buf.Length; j++)
                 buf[j] = 0x00;
 
@@ -769,13 +779,15 @@ namespace Modem
 
             EnableControls(false);
 
-            // The handle is cleared whatever the result. isConnected stays true if the hang-up
-            // fails, so another hang-up can still be tried.
+            // The handle and isConnected are cleared only if the hang-up succeeds, so another
+            // hang-up can still be tried with the same handle.
             this.error = RAS.RasHangUp(this.pRasConn);
-            this.pRasConn = IntPtr.Zero;
 
             if (this.error == RAS.RASError.SUCCESS)
+            {
+                this.pRasConn = IntPtr.Zero;
                 this.isConnected = false;
+            }
 
             EnableControls(true);
 
@@ -938,6 +950,7 @@ namespace Modem
 						else
 							AddString("SimEnterPin failed");
 					}
+					d.Dispose();
 					break;
 				case MODEM_SIM_PIN_AUTH_STATUS.PIN_STATUS_PUKREQUIRED:
 					AddString("PUK");
@@ -961,6 +974,7 @@ namespace Modem
 						else
 							AddString("SimEnterPuk failed");
 					}
+					d.Dispose();
 					break;
 				case MODEM_SIM_PIN_AUTH_STATUS.PIN_STATUS_SIMNOTINSERTED:
 					AddString("SIM not inserted");

@@ -110,6 +110,49 @@ namespace DemoTests
         }
 
         [Fact]
+        public void DialErrorReportedMidwayHangsUpAndGivesTheControlsBack()
+        {
+            Form1 form = PoweredUp("modem");
+            using (TraceLog trace = new TraceLog())
+            {
+                Click(form, "btnRasDial");
+                Assert.False(Ui.Field<Button>(form, "btnRasDial").Enabled);
+                // RAS reports a failed authentication: the state it reached, with the error (691).
+                Message m = Message.Create(form.msgWnd.Hwnd, 0xCCCD, new System.IntPtr((int)_Native.RAS.RasConnState.RASCS_Authenticate), new System.IntPtr(691));
+                Microsoft.WindowsCE.Forms.MessageWindow.PostMessage(ref m);
+                Assert.True(Ui.WaitFor(() => Ui.Field<Button>(form, "btnRasDial").Enabled, 1000));
+                Assert.Contains("RasHangUp", trace.Lines);
+            }
+            Ui.WaitFor(() => false, 2500);
+            Assert.DoesNotContain("RAS : RASCS_Connected", Log(form));
+            Assert.False(form.isConnected);
+            form.Close();
+        }
+
+        [Fact]
+        public void ApnTooLongForTheEntryIsRefusedWithoutACrash()
+        {
+            Form1 form = PoweredUp("modem");
+            Ui.Field<TextBox>(form, "tbxAPN").Text = "internet.long-name.carrier.example";
+            Click(form, "btnRasDial");
+            Assert.Equal("CreateRasEntryName : " + _Native.RAS.RASError.ERROR_UNKNOWN, Log(form)[Log(form).Count - 1]);
+            Assert.True(Ui.Field<Button>(form, "btnRasDial").Enabled);
+            Ui.Field<TextBox>(form, "tbxAPN").Text = "www.apn.example";
+            Dial(form);
+            Click(form, "btnRasHangUp");
+            Assert.True(Ui.WaitFor(() => Log(form).Contains("RAS : RASCS_Disconnected")));
+            Ui.Field<TextBox>(form, "tbxAPN").Text = "internet.long-name.carrier.example";
+            using (TraceLog trace = new TraceLog())
+            {
+                Click(form, "btnRasDial");
+                Assert.Contains("modifyAPN : APN too long", Log(form));
+                Assert.Contains(trace.Lines, line => line.StartsWith("RasDial HSDPA-MDM *99# +CGDCONT=1,\"IP\",\"www.apn.example\" "));
+            }
+            Assert.True(Ui.WaitFor(() => form.isConnected));
+            form.Close();
+        }
+
+        [Fact]
         public void RssiIsRead()
         {
             Form1 form = PoweredUp("modem");
