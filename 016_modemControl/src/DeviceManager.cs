@@ -186,7 +186,8 @@ namespace modemControl
 		/// <summary>
 		/// Order matters. Setting the event first releases a power-up or wake-up flow blocked in
 		/// WaitOne before the event is closed. The status thread is stopped before the modem
-		/// context is freed because that thread calls into m_Modem.
+		/// context is freed because that thread calls into m_Modem. The message window goes after
+		/// the hang-up, so no dial message reaches a disposed manager.
 		/// </summary>
 		public void Dispose()
 		{
@@ -202,6 +203,13 @@ namespace modemControl
 			if (  m_pRasConn != IntPtr.Zero )
 			{
 				HangUp();
+			}
+
+			if ( m_MsgWnd != null )
+			{
+				m_MsgWnd.OnWndMsg -= new NotiMsgWindow.OnWndMsgEventHandler( m_MsgWnd_OnWndMsg );
+				m_MsgWnd.Dispose();
+				m_MsgWnd = null;
 			}
 
 			if ( m_Modem != null )

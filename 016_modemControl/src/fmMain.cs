@@ -27,6 +27,8 @@ namespace modemControl
 
 		private Icon m_iconStatus;
 
+		private readonly object m_iconLock = new object();
+
 		private _Native.RAS.RasConnState rasConnState = _Native.RAS.RasConnState.RASCS_Unknown;
 
 		private IContainer components;
@@ -245,7 +247,11 @@ namespace modemControl
 			Cursor.Current = (enabled ? Cursors.Default : Cursors.WaitCursor);
 		}
 
-		private void DisplayAuthWindow(NModemApi.MODEM_SIM_PIN_AUTH_STATUS AuthStatus)
+		/// <summary>
+		/// Returns false when no code was entered: the dialog was cancelled or the status asks for
+		/// none.
+		/// </summary>
+		private bool DisplayAuthWindow(NModemApi.MODEM_SIM_PIN_AUTH_STATUS AuthStatus)
 		{
 			fmAuth authForm = null;
 			NModemApi.MODEM_SIM_PIN_AUTH_STATUS result = NModemApi.MODEM_SIM_PIN_AUTH_STATUS.MODEM_AUTH_STATUS_NO_ERROR;
@@ -270,12 +276,12 @@ namespace modemControl
 							message = "Incorrect input value";
 							this.tbxAuthStatus.Text = message;
 							MessageBox.Show(message);
-							return;
+							return true;
 						case NModemApi.MODEM_SIM_PIN_AUTH_STATUS.MODEM_AUTH_STATUS_AUTHENTICATION_FAILURE:
 							message = "Incorrect password";
 							this.tbxAuthStatus.Text = message;
 							MessageBox.Show(message);
-							return;
+							return true;
 						default:
 							// After a PUK entry that is neither rejected as bad input nor refused,
 							// this waits on the UI thread, in 250 ms steps, until the modem leaves
@@ -293,7 +299,7 @@ namespace modemControl
 								message = "EnterPUK Failed";
 							}
 							this.tbxAuthStatus.Text = message;
-							return;
+							return true;
 						}
 					}
 				}
@@ -336,8 +342,10 @@ namespace modemControl
 						message = "EnterPIN Failed";
 					}
 					this.tbxAuthStatus.Text = message;
+					return true;
 				}
 			}
+			return false;
 		}
 
 		public void ModemAuthStatusChangeEvent(NModemApi.MODEM_SIM_PIN_AUTH_STATUS AuthStatus)
@@ -449,9 +457,9 @@ namespace modemControl
 			{
 				return;
 			}
-			// The lock is taken on the current icon object, but the field is then reassigned
-			// inside the lock. A second caller may therefore lock a different object.
-			lock (this.m_iconStatus)
+			// The lock is taken on an object of its own, since the icon field is reassigned inside
+			// it; callers from the network status thread and the UI thread take turns.
+			lock (this.m_iconLock)
 			{
 				if (rasConnected)
 				{
@@ -620,9 +628,10 @@ namespace modemControl
 			this.EnableControl(false, true);
 			this.rasConnState = _Native.RAS.RasConnState.RASCS_Unknown;
 			// The loop ends when a RAS event reports Connected or Disconnected, or when the device
-			// manager already reports a connection. rasConnState is reset to Unknown first, so a
+			// manager already reports a connection or no longer a dial in progress (a dial that
+			// ended before this worker started). rasConnState is reset to Unknown first, so a
 			// state left from an earlier dial does not end the animation at once.
-			while (this.rasConnState != _Native.RAS.RasConnState.RASCS_Connected && this.rasConnState != _Native.RAS.RasConnState.RASCS_Disconnected && !this.devManager.Connected)
+			while (this.rasConnState != _Native.RAS.RasConnState.RASCS_Connected && this.rasConnState != _Native.RAS.RasConnState.RASCS_Disconnected && !this.devManager.Connected && this.devManager.isBusy)
 			{
 				switch (frame)
 				{
@@ -702,9 +711,8 @@ namespace modemControl
 			this.rasConnState = _Native.RAS.RasConnState.RASCS_Unknown;
 			this.EnableControl(false, true);
 			DIAL_RESULT dialResult;
-			// A SIM PIN or PUK result shows the auth dialog and then dials again. Only success,
-			// missing dial settings, a missing SIM or any other result leaves the loop. If the
-			// user keeps cancelling the dialog, the loop repeats.
+			// A SIM PIN or PUK result shows the auth dialog and then dials again. Success, missing
+			// dial settings, a missing SIM, a cancelled dialog or any other result leaves the loop.
 			while (true)
 			{
 				dialResult = this.devManager.DialUp(new WaitCallback(this.ConnectingIconThreadProc));
@@ -735,7 +743,10 @@ namespace modemControl
 				}
 				if (dialResult == DIAL_RESULT.SIM_PIN)
 				{
-					this.DisplayAuthWindow(NModemApi.MODEM_SIM_PIN_AUTH_STATUS.MODEM_AUTH_STATUS_SIM_PIN);
+					if (!this.DisplayAuthWindow(NModemApi.MODEM_SIM_PIN_AUTH_STATUS.MODEM_AUTH_STATUS_SIM_PIN))
+					{
+						break;
+					}
 				}
 				else
 				{
@@ -743,7 +754,10 @@ namespace modemControl
 					{
 						break;
 					}
-					this.DisplayAuthWindow(NModemApi.MODEM_SIM_PIN_AUTH_STATUS.MODEM_AUTH_STATUS_SIM_PUK);
+					if (!this.DisplayAuthWindow(NModemApi.MODEM_SIM_PIN_AUTH_STATUS.MODEM_AUTH_STATUS_SIM_PUK))
+					{
+						break;
+					}
 				}
 			}
 			// Any other failing result also re-enables the controls. POWER_OFF only adds the step

@@ -244,6 +244,27 @@ namespace DemoTests
         }
 
         [Fact]
+        public void CancellingThePinDialogOfAConnectStopsTheConnect()
+        {
+            fmMain form = Start("modem-huawei-locked");
+            Answering(() =>
+            {
+                Click(form, "btnPwrUp");
+                Assert.True(Ui.WaitFor(() => Text(form, "tbxAuthStatus") == "PIN" && !Get<bool>(Manager(form), "isBusy"), 15000));
+            }, (f, text) => DialogResult.Cancel);
+            int asked = 0;
+            List<string> boxes = Answering(() => Click(form, "btnConnect"), (f, text) =>
+            {
+                if (++asked == 1) return DialogResult.Cancel;
+                Ui.Field<TextBox>(f, "tbxCode").Text = "1234";
+                return DialogResult.OK;
+            });
+            Assert.Equal(new[] { "SIM Authentication" }, boxes);
+            Assert.True(Ui.Field<Button>(form, "btnConnect").Enabled);
+            Exit(form);
+        }
+
+        [Fact]
         public void WrongLastPinAsksForThePukAtTheNextPowerUp()
         {
             fmMain form = Start("modem-locked");
