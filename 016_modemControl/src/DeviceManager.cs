@@ -728,8 +728,8 @@ namespace modemControl
 		}
 
 		/// <summary>
-		/// The handle is cleared whatever RasHangUp returns, so a second call is a no-op.
-		/// m_isConnected is cleared only on success.
+		/// The handle and m_isConnected are cleared only on success, so a failed hang-up can be
+		/// tried again with the same handle.
 		/// </summary>
 		public bool HangUp()
 		{
@@ -741,10 +741,10 @@ namespace modemControl
 			DestroyNetworkStatusThread();
 
 			RAS.RASError ret = RAS.RasHangUp( m_pRasConn );
-			m_pRasConn = IntPtr.Zero;
 			
 			if ( ret == RAS.RASError.ERROR_SUCCESS )
 			{
+				m_pRasConn = IntPtr.Zero;
 				m_isConnected = false;
 			}
 
