@@ -1236,8 +1236,8 @@ namespace modemControl
 
 		/// <summary>
 		/// Handles asynchronous RasDial progress. Disconnected clears the handle so a later HangUp
-		/// doesn't hang up a dead connection. Every state, intermediate ones included, is forwarded
-		/// to RasStatusChangedEvent.
+		/// doesn't hang up a dead connection; a state reported with an error hangs the failed dial
+		/// up. Every state, intermediate ones included, is forwarded to RasStatusChangedEvent.
 		/// </summary>
 		private void m_MsgWnd_OnWndMsg( int nMessage, IntPtr wParam, IntPtr lParam )
 		{
@@ -1267,6 +1267,10 @@ namespace modemControl
 						}
 
 						SetIsBusyStatus(false);
+					}
+					else if ( error != 0 )
+					{
+						HangUp();
 					}
 
 					this.m_isConnected = false;

@@ -192,6 +192,27 @@ namespace DemoTests
         }
 
         [Fact]
+        public void DialErrorReportedMidwayHangsUp()
+        {
+            fmMain form = Start("modem", Apn);
+            PowerUp(form, "Registered, 2G Network");
+            using (TraceLog trace = new TraceLog())
+            {
+                Click(form, "btnConnect");
+                Assert.True(Ui.WaitFor(() => Lines(form, "lbxRasStatus").Contains("RASCS_OpenPort")));
+                // RAS reports a failed authentication: the state it reached, with the error (691).
+                IntPtr window = Ui.Field<Microsoft.WindowsCE.Forms.MessageWindow>(Manager(form), "m_MsgWnd").Hwnd;
+                Message m = Message.Create(window, 0xCCCD, new IntPtr((int)_Native.RAS.RasConnState.RASCS_Authenticate), new IntPtr(691));
+                Microsoft.WindowsCE.Forms.MessageWindow.PostMessage(ref m);
+                Assert.True(Ui.WaitFor(() => trace.Lines.Contains("RasHangUp"), 1000));
+            }
+            Assert.True(Ui.WaitFor(() => Lines(form, "lbxRasStatus").Contains("RASCS_Disconnected") && Ui.Field<Button>(form, "btnPwrUp").Enabled));
+            Ui.WaitFor(() => false, 2000);
+            Assert.DoesNotContain("RASCS_Connected", Lines(form, "lbxRasStatus"));
+            Exit(form);
+        }
+
+        [Fact]
         public void RedialUsesThePhoneNumberSavedInSettings()
         {
             fmMain form = Start("modem", Apn);
