@@ -186,7 +186,8 @@ namespace modemControl
 		/// <summary>
 		/// Order matters. Setting the event first releases a power-up or wake-up flow blocked in
 		/// WaitOne before the event is closed. The status thread is stopped before the modem
-		/// context is freed because that thread calls into m_Modem.
+		/// context is freed because that thread calls into m_Modem. The message window goes after
+		/// the hang-up, so no dial message reaches a disposed manager.
 		/// </summary>
 		public void Dispose()
 		{
@@ -202,6 +203,13 @@ namespace modemControl
 			if (  m_pRasConn != IntPtr.Zero )
 			{
 				HangUp();
+			}
+
+			if ( m_MsgWnd != null )
+			{
+				m_MsgWnd.OnWndMsg -= new NotiMsgWindow.OnWndMsgEventHandler( m_MsgWnd_OnWndMsg );
+				m_MsgWnd.Dispose();
+				m_MsgWnd = null;
 			}
 
 			if ( m_Modem != null )
@@ -720,8 +728,8 @@ namespace modemControl
 		}
 
 		/// <summary>
-		/// The handle is cleared whatever RasHangUp returns, so a second call is a no-op.
-		/// m_isConnected is cleared only on success.
+		/// The handle and m_isConnected are cleared only on success, so a failed hang-up can be
+		/// tried again with the same handle.
 		/// </summary>
 		public bool HangUp()
 		{
@@ -733,10 +741,10 @@ namespace modemControl
 			DestroyNetworkStatusThread();
 
 			RAS.RASError ret = RAS.RasHangUp( m_pRasConn );
-			m_pRasConn = IntPtr.Zero;
 			
 			if ( ret == RAS.RASError.ERROR_SUCCESS )
 			{
+				m_pRasConn = IntPtr.Zero;
 				m_isConnected = false;
 			}
 
@@ -1228,8 +1236,8 @@ namespace modemControl
 
 		/// <summary>
 		/// Handles asynchronous RasDial progress. Disconnected clears the handle so a later HangUp
-		/// doesn't hang up a dead connection. Every state, intermediate ones included, is forwarded
-		/// to RasStatusChangedEvent.
+		/// doesn't hang up a dead connection; a state reported with an error hangs the failed dial
+		/// up. Every state, intermediate ones included, is forwarded to RasStatusChangedEvent.
 		/// </summary>
 		private void m_MsgWnd_OnWndMsg( int nMessage, IntPtr wParam, IntPtr lParam )
 		{
@@ -1259,6 +1267,10 @@ namespace modemControl
 						}
 
 						SetIsBusyStatus(false);
+					}
+					else if ( error != 0 )
+					{
+						HangUp();
 					}
 
 					this.m_isConnected = false;

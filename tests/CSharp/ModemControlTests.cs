@@ -192,6 +192,27 @@ namespace DemoTests
         }
 
         [Fact]
+        public void DialErrorReportedMidwayHangsUp()
+        {
+            fmMain form = Start("modem", Apn);
+            PowerUp(form, "Registered, 2G Network");
+            using (TraceLog trace = new TraceLog())
+            {
+                Click(form, "btnConnect");
+                Assert.True(Ui.WaitFor(() => Lines(form, "lbxRasStatus").Contains("RASCS_OpenPort")));
+                // RAS reports a failed authentication: the state it reached, with the error (691).
+                IntPtr window = Ui.Field<Microsoft.WindowsCE.Forms.MessageWindow>(Manager(form), "m_MsgWnd").Hwnd;
+                Message m = Message.Create(window, 0xCCCD, new IntPtr((int)_Native.RAS.RasConnState.RASCS_Authenticate), new IntPtr(691));
+                Microsoft.WindowsCE.Forms.MessageWindow.PostMessage(ref m);
+                Assert.True(Ui.WaitFor(() => trace.Lines.Contains("RasHangUp"), 1000));
+            }
+            Assert.True(Ui.WaitFor(() => Lines(form, "lbxRasStatus").Contains("RASCS_Disconnected") && Ui.Field<Button>(form, "btnPwrUp").Enabled));
+            Ui.WaitFor(() => false, 2000);
+            Assert.DoesNotContain("RASCS_Connected", Lines(form, "lbxRasStatus"));
+            Exit(form);
+        }
+
+        [Fact]
         public void RedialUsesThePhoneNumberSavedInSettings()
         {
             fmMain form = Start("modem", Apn);
@@ -240,6 +261,27 @@ namespace DemoTests
             fmMain form = Start("modem-locked");
             Assert.Equal(new[] { "SIM Authentication" }, PowerUp(form, "Registered, 3G Network", "1234"));
             Assert.Equal("Ready", Text(form, "tbxAuthStatus"));
+            Exit(form);
+        }
+
+        [Fact]
+        public void CancellingThePinDialogOfAConnectStopsTheConnect()
+        {
+            fmMain form = Start("modem-huawei-locked");
+            Answering(() =>
+            {
+                Click(form, "btnPwrUp");
+                Assert.True(Ui.WaitFor(() => Text(form, "tbxAuthStatus") == "PIN" && !Get<bool>(Manager(form), "isBusy"), 15000));
+            }, (f, text) => DialogResult.Cancel);
+            int asked = 0;
+            List<string> boxes = Answering(() => Click(form, "btnConnect"), (f, text) =>
+            {
+                if (++asked == 1) return DialogResult.Cancel;
+                Ui.Field<TextBox>(f, "tbxCode").Text = "1234";
+                return DialogResult.OK;
+            });
+            Assert.Equal(new[] { "SIM Authentication" }, boxes);
+            Assert.True(Ui.Field<Button>(form, "btnConnect").Enabled);
             Exit(form);
         }
 
