@@ -82,6 +82,8 @@ namespace DemoTests
             Form1 form = Open();
             Assert.Equal(new[] { "invalid masking pattern" }, Inventory(form, "radioMaskEx", "30G0"));
             Assert.Equal(new[] { "invalid masking pattern" }, Inventory(form, "radioSelMask", "3000", "300"));
+            // A blank inside a pair is no hex digit either.
+            Assert.Equal(new[] { "invalid masking pattern" }, Inventory(form, "radioMaskEx", "300 3036"));
             form.Close();
         }
 

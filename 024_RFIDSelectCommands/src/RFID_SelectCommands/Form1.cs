@@ -168,7 +168,7 @@ namespace RFID_SelectCommands
         }
         /// <summary>
         /// True only for a non-empty, even-length string whose every two-character pair parses as a
-        /// hex byte, e.g. "3A0F" is true and "3A0" or "3G" is false.
+        /// hex byte, e.g. "3A0F" is true and "3A0", "3G" or "3 " is false.
         /// </summary>
         public static bool IsHexString(string str)
         {
@@ -185,7 +185,7 @@ namespace RFID_SelectCommands
                 try
                 {
                     hstr = str.Substring(hstart, 2);
-                    byte result = byte.Parse(hstr, System.Globalization.NumberStyles.HexNumber);
+                    byte result = byte.Parse(hstr, System.Globalization.NumberStyles.AllowHexSpecifier);
                     hstart += 2;
                     success = true;
                 }
