@@ -323,7 +323,8 @@ namespace RF900Demo
             ScanKeys.Add(Convert.ToInt32(242));  // Right trigger key
             ScanKeys.Add(Convert.ToInt32(243));
 
-            qTags = new Queue();
+            // The reader's callback enqueues while dequeProc dequeues on a pool thread.
+            qTags = Queue.Synchronized(new Queue());
             htTags = new Hashtable();
             areExitElapsedTimeProc = new AutoResetEvent(false);
 
@@ -379,12 +380,15 @@ namespace RF900Demo
 
                 // areStartDeque is null once dequeProc has consumed the first signal, so only the
                 // first event of a run wakes the worker; later events are picked up by its polling
-                // loop.
-                if (areStartDeque != null)
+                // loop. The lock keeps dequeProc from closing it between the check and Set.
+                lock (this)
                 {
-                    // When We came here, We switch the AutoResetEvent variable to signaled
-                    // So DequeueThread can start walking.
-                    areStartDeque.Set();
+                    if (areStartDeque != null)
+                    {
+                        // When We came here, We switch the AutoResetEvent variable to signaled
+                        // So DequeueThread can start walking.
+                        areStartDeque.Set();
+                    }
                 }
             }
             else
@@ -473,11 +477,14 @@ namespace RF900Demo
             // This is waiting signal from OnGetData event.
             // if no arrived, this logic will not be going next step.
             frmMain mainForm = (frmMain)state;
-            // The event is closed and nulled here, so the callback, StopOperation and
-            // StartInventory must all null-check areStartDeque before calling Set.
+            // The event is closed and nulled here under the form's lock, so the callback and
+            // StopOperation null-check areStartDeque under the same lock before calling Set.
             mainForm.areStartDeque.WaitOne(); // WaitHandle
-            mainForm.areStartDeque.Close();   // WaitHandle Close
-            mainForm.areStartDeque = null;
+            lock (mainForm)
+            {
+                mainForm.areStartDeque.Close();   // WaitHandle Close
+                mainForm.areStartDeque = null;
+            }
 
             TagInfo tagInfo;
             int itemIndex = -1;
@@ -651,9 +658,12 @@ namespace RF900Demo
                 rfid880api.Stop();
                 // Waking dequeProc here lets it exit when a run is stopped before any tag event;
                 // it still loops until bStoped is set by the callback.
-                if (areStartDeque != null)
+                lock (this)
                 {
-                    areStartDeque.Set();
+                    if (areStartDeque != null)
+                    {
+                        areStartDeque.Set();
+                    }
                 }
                 areExitElapsedTimeProc.Set();
             }

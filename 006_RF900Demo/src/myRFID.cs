@@ -120,7 +120,8 @@ namespace RF900Demo
             bStopInventory = false;
             // The queue, event and worker thread exist only after the device is set up.
             // StartInventory, StopInventory and ReleaseResources assume this method returned true.
-            queTags = new Queue();
+            // The callback enqueues while the worker thread dequeues.
+            queTags = Queue.Synchronized(new Queue());
             eventStartInventory = new AutoResetEvent(false);
             threadInventory = new Thread(threadInventoryProc);
             // As a background thread, the worker does not keep the process alive after the form
@@ -224,7 +225,9 @@ namespace RF900Demo
             {
                 case RFID_CALLBACK_TYPE.RFID_CALLBACK_READ_DATA://盘点的回调
                     //将盘点数据传给队列
-                    ThreadPool.QueueUserWorkItem(new WaitCallback(EnqueueProc), strCallbackData);
+                    // Enqueued here, in the order the callbacks come, so every tag is queued before
+                    // a later finish callback starts the drain check.
+                    EnqueueProc(strCallbackData);
                     break;
 
                 case RFID_CALLBACK_TYPE.RFID_CALLBACK_FINISHED://停止盘点的回调
@@ -271,7 +274,7 @@ namespace RF900Demo
         }
 
         /// <summary>
-        /// 启动线程将盘点数据写入队列
+        /// 将盘点数据写入队列
         /// </summary>
         /// <param name="obj">盘点数据对象</param>
         private void EnqueueProc(object obj)
