@@ -171,8 +171,9 @@ Partial Public Class Form1
 
         ' Create a HashTable to store TagInfo data type;
         htTags = New Hashtable()
-        ' Create a queue to store strings that  show tag messages;
-        qTags = New Queue()
+        ' Create a queue to store strings that  show tag messages; the callback enqueues while the
+        ' dequeue thread dequeues, so it is synchronized.
+        qTags = Queue.Synchronized(New Queue())
         ' Set a AutoResetEvent;
         eventStartDequeue = New AutoResetEvent(False)
         ' Set bool variable exitThread equala false;
@@ -204,9 +205,10 @@ Partial Public Class Form1
 
         ' Exit the inventory thread.
         If threadDequeue Is Nothing = False Then
-            ' The flag is set before the event is signalled, so the woken thread sees it and
-            ' leaves its outer loop.
+            ' The flags are set before the event is signalled, so the woken thread drains the queue
+            ' and leaves both loops, even when the stop reply came after rfid was cleared.
             exitThread = True
+            isRunning = False
             ' Wake up the thread
             eventStartDequeue.Set()
             ' Waits for the dequeue thread to finish before the event it waits on is closed below.

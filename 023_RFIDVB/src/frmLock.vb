@@ -5,8 +5,8 @@ Public Partial Class frmLock
     Public targetTag As String = String.Empty
 
     ''' <summary>
-    ''' This is a field, not a local. If Permalock or Permaunlock runs with no area checked, it
-    ''' keeps the previous click's value, or OTHER_ERROR on the first click.
+    ''' This is a field, not a local. Each click sets it back to OTHER_ERROR, which Permalock or
+    ''' Permaunlock with no area checked lists.
     ''' </summary>
     Dim result As RFID_RESULT = RFID_RESULT.OTHER_ERROR
 
@@ -120,6 +120,7 @@ Public Partial Class frmLock
         ' they return.
         btnAction.Enabled = False
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
+        result = RFID_RESULT.OTHER_ERROR
         Select Case cbxAction.SelectedIndex
             Case 0
                 lockFields.bAccessPassword = chkAccessPassword.Checked
