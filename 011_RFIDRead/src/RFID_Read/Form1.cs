@@ -76,9 +76,9 @@ namespace RFID_Read
 			if(result != RFID_RESULT.RFID_API_SUCCESS)
 			{
 				System.Windows.Forms.MessageBox.Show("PowerOn : " + result.ToString());
-                // Exit does not stop the constructor, so the steps below still run on a reader
-                // that failed to power on.
+                // Exit does not stop the constructor, so it returns here itself.
                 System.Windows.Forms.Application.Exit();
+                return;
             }
 			
 			//
@@ -92,6 +92,7 @@ namespace RFID_Read
 				
 				System.Windows.Forms.MessageBox.Show("Open : " + result.ToString());
                 System.Windows.Forms.Application.Exit();
+                return;
             }
 
 			//
@@ -201,7 +202,10 @@ namespace RFID_Read
 			//
 			// WaitOne end
 			//
-			if(eventDone != null) eventDone.Set();
+			lock(this)
+			{
+				if(eventDone != null) eventDone.Set();
+			}
 			// Runs on whatever thread the library calls back on and touches listBox1 directly,
 			// unlike the worker methods that go through BeginInvoke.
 			AddString("async data : " + tempStr);
@@ -229,8 +233,6 @@ namespace RFID_Read
 		public void asyncReadWaitCallbackProc(Object obj)
 		{
 			RFID_RESULT result = RFID_RESULT.RFID_API_UNDEFINED_ERROR;
-			// Set on the pool thread, so a second click arriving before this line can still queue
-			// another worker.
 			isRunning = true;
 
 			if(eventDone == null)
@@ -288,14 +290,17 @@ namespace RFID_Read
 			}
 
 			// The event is closed and cleared so the next run creates a fresh one and stray
-			// callbacks after this point find it null.
-			if(eventDone != null)
+			// callbacks after this point find it null; the callback checks it under the same lock.
+			lock(this)
 			{
-				//
-				// Close event
-				//
-				eventDone.Close();
-				eventDone = null;
+				if(eventDone != null)
+				{
+					//
+					// Close event
+					//
+					eventDone.Close();
+					eventDone = null;
+				}
 			}
 
 			isRunning = false;
@@ -371,8 +376,13 @@ namespace RFID_Read
 			//
 			// Step 21. Start RFID Reader
 			//
+			// The flag is set here, on the UI thread, so a second click cannot queue another
+			// worker before this one starts.
 			if(!isRunning)
+			{
+				isRunning = true;
 				ThreadPool.QueueUserWorkItem(new WaitCallback(this.syncReadWaitCallbackProc));
+			}
 			
 			return true;
 		}
@@ -383,7 +393,10 @@ namespace RFID_Read
 			// Step 21. Start RFID Reader
 			//
 			if(!isRunning)
+			{
+				isRunning = true;
 				ThreadPool.QueueUserWorkItem(new WaitCallback(this.asyncReadWaitCallbackProc));
+			}
 
 			return true;
 		}

@@ -27,8 +27,8 @@ namespace RFID_Read
 		public static AutoResetEvent eventDone = null;
 		public const string title = "RFID SequentialReadingExample";
 		/// <summary>
-		/// Guards against queueing a second read while one is running; it is a plain flag, not a
-		/// lock, so two quick clicks can still both pass the check.
+		/// Guards against queueing a second read while one is running; the click sets it before
+		/// queueing, so two quick clicks cannot both pass the check.
 		/// </summary>
 		public static bool isRunning = false;
 		public static bool TidChecked = true;
@@ -121,6 +121,7 @@ namespace RFID_Read
 					// Stop comes before Close so that a read still in progress is ended first.
 					rfid.Stop();
 					rfid.Close();
+					rfid.PowerOff();
 				}
 				rfid = null;
 			}
@@ -185,9 +186,12 @@ namespace RFID_Read
 			if (result.Equals("OK"))
 				return; // ignore
 			// Only an async-read callback wakes the worker, whatever text it carries.
+			// The lock keeps the worker from closing eventDone between the check and Set.
 			if (cbData.CallbackType == RFID_CALLBACK_TYPE.RFID_CALLBACK_ASYNC_READ) { // done
-				if (eventDone != null)
-					eventDone.Set();
+				lock (this) {
+					if (eventDone != null)
+						eventDone.Set();
+				}
 			}
 
 			// Every result except "Success" is logged, including read data.
@@ -249,9 +253,11 @@ namespace RFID_Read
 					eventDone.WaitOne();
 			}
 
-			if (eventDone != null) {
-				eventDone.Close();
-				eventDone = null;
+			lock (this) {
+				if (eventDone != null) {
+					eventDone.Close();
+					eventDone = null;
+				}
 			}
 			isRunning = false;
 		}
@@ -302,15 +308,19 @@ namespace RFID_Read
 		{
 			// When a read is already running, the click is ignored. The method returns true
 			// whether or not work was queued.
-			if (isRunning == false)
+			if (isRunning == false) {
+				isRunning = true;
 				ThreadPool.QueueUserWorkItem(new WaitCallback(syncReadWaitCallbackProc));
+			}
 			return true;
 		}
 
 		public bool asynchronousRead()
 		{
-			if (isRunning == false)
+			if (isRunning == false) {
+				isRunning = true;
 				ThreadPool.QueueUserWorkItem(new WaitCallback(asyncReadWaitCallbackProc));
+			}
 			return true;
 		}
 
