@@ -59,6 +59,7 @@ namespace RFID_ExtendedInformation
 				result = rfid.PowerOn();
 				if (result != RFID_RESULT.RESULT_SUCCESS)
 				{
+					rfid = null;
 					MessageBox.Show("PowerOn : " + result.ToString());
 					return;
 				}
