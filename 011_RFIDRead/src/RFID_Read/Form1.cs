@@ -206,9 +206,9 @@ namespace RFID_Read
 			{
 				if(eventDone != null) eventDone.Set();
 			}
-			// Runs on whatever thread the library calls back on and touches listBox1 directly,
-			// unlike the worker methods that go through BeginInvoke.
-			AddString("async data : " + tempStr);
+			// Runs on whatever thread the library calls back on, so it reaches listBox1 through
+			// BeginInvoke, as the worker methods do.
+			this.BeginInvoke(new delegateAddString(AddString), new object[]{"async data : " + tempStr});
 
 			return;
 		}

@@ -194,9 +194,10 @@ namespace RFID_Read
 				}
 			}
 
-			// Every result except "Success" is logged, including read data.
+			// Every result except "Success" is logged, including read data, through BeginInvoke as
+			// the workers do, whatever thread the library calls back on.
 			if (!result.Equals("Success"))
-				AddString("async data : " + result);
+				BeginInvoke(new delegateAddString(AddString), new object[] { "async data : " + result });
 		}
 
 		// used window message
