@@ -170,22 +170,33 @@ namespace DemoTests
             Exit(form);
         }
 
-        [Fact]
-        public void CancelWhileDiallingHangsUp()
+        /// <summary>Dials until RAS reaches the state, lets stop end the dial (it checks the
+        /// hang-up in the trace), then waits for the end of the dial, which never connects.</summary>
+        static fmMain StopDialling(string state, Action<fmMain, TraceLog> stop)
         {
             fmMain form = Start("modem", Apn);
             PowerUp(form, "Registered, 2G Network");
             using (TraceLog trace = new TraceLog())
             {
                 Click(form, "btnConnect");
-                Assert.True(Ui.WaitFor(() => Lines(form, "lbxRasStatus").Contains("RASCS_PortOpened")));
-                Assert.Equal("Cancel", Text(form, "btnDisconnect"));
-                Click(form, "btnDisconnect");
-                Assert.Contains("RasHangUp", trace.Lines);
+                Assert.True(Ui.WaitFor(() => Lines(form, "lbxRasStatus").Contains(state)));
+                stop(form, trace);
             }
             Assert.True(Ui.WaitFor(() => Lines(form, "lbxRasStatus").Contains("RASCS_Disconnected") && Ui.Field<Button>(form, "btnPwrUp").Enabled));
             Ui.WaitFor(() => false, 2000);
             Assert.DoesNotContain("RASCS_Connected", Lines(form, "lbxRasStatus"));
+            return form;
+        }
+
+        [Fact]
+        public void CancelWhileDiallingHangsUp()
+        {
+            fmMain form = StopDialling("RASCS_PortOpened", (dialling, trace) =>
+            {
+                Assert.Equal("Cancel", Text(dialling, "btnDisconnect"));
+                Click(dialling, "btnDisconnect");
+                Assert.Contains("RasHangUp", trace.Lines);
+            });
             Assert.False(Get<bool>(Manager(form), "Connected"));
             Assert.Equal("Disconnect", Text(form, "btnDisconnect"));
             Exit(form);
@@ -194,21 +205,14 @@ namespace DemoTests
         [Fact]
         public void DialErrorReportedMidwayHangsUp()
         {
-            fmMain form = Start("modem", Apn);
-            PowerUp(form, "Registered, 2G Network");
-            using (TraceLog trace = new TraceLog())
+            fmMain form = StopDialling("RASCS_OpenPort", (dialling, trace) =>
             {
-                Click(form, "btnConnect");
-                Assert.True(Ui.WaitFor(() => Lines(form, "lbxRasStatus").Contains("RASCS_OpenPort")));
                 // RAS reports a failed authentication: the state it reached, with the error (691).
-                IntPtr window = Ui.Field<Microsoft.WindowsCE.Forms.MessageWindow>(Manager(form), "m_MsgWnd").Hwnd;
+                IntPtr window = Ui.Field<Microsoft.WindowsCE.Forms.MessageWindow>(Manager(dialling), "m_MsgWnd").Hwnd;
                 Message m = Message.Create(window, 0xCCCD, new IntPtr((int)_Native.RAS.RasConnState.RASCS_Authenticate), new IntPtr(691));
                 Microsoft.WindowsCE.Forms.MessageWindow.PostMessage(ref m);
                 Assert.True(Ui.WaitFor(() => trace.Lines.Contains("RasHangUp"), 1000));
-            }
-            Assert.True(Ui.WaitFor(() => Lines(form, "lbxRasStatus").Contains("RASCS_Disconnected") && Ui.Field<Button>(form, "btnPwrUp").Enabled));
-            Ui.WaitFor(() => false, 2000);
-            Assert.DoesNotContain("RASCS_Connected", Lines(form, "lbxRasStatus"));
+            });
             Exit(form);
         }
 
