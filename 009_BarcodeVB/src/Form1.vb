@@ -56,9 +56,9 @@ Partial Public Class Form1
             End If
             Dim hwnd = Utils.FindWindow(BarcodeEmulatorInfo.WindowClass, BarcodeEmulatorInfo.WindowTitle)
             If hwnd <> IntPtr.Zero Then
-                ' &H111 is WM_COMMAND. Sending the emulator's close ID shuts it down before this
+                ' Sending the emulator's close ID shuts it down before this
                 ' form opens the scanner.
-                Utils.SendMessage(hwnd, &H111, BarcodeEmulatorInfo.CloseID, 0)
+                Utils.SendMessage(hwnd, Utils.WM_COMMAND, BarcodeEmulatorInfo.CloseID, 0)
             End If
 
             barcode = New BarcodeApi()
@@ -71,12 +71,12 @@ Partial Public Class Form1
                 ' These are the trigger key values matched in OnKeyDown and OnKeyUp. They are
                 ' stored as Int32 so that Contains(e.KeyValue) finds them.
                 specifiedKeys = New ArrayList()
-                specifiedKeys.Add(Convert.ToInt32(118))
-                specifiedKeys.Add(Convert.ToInt32(119))
-                specifiedKeys.Add(Convert.ToInt32(120))
-                specifiedKeys.Add(Convert.ToInt32(121))
-                specifiedKeys.Add(Convert.ToInt32(122))
-                specifiedKeys.Add(Convert.ToInt32(130))
+                specifiedKeys.Add(Convert.ToInt32(Keys.F7))
+                specifiedKeys.Add(Convert.ToInt32(Keys.F8))
+                specifiedKeys.Add(Convert.ToInt32(Keys.F9))
+                specifiedKeys.Add(Convert.ToInt32(Keys.F10))
+                specifiedKeys.Add(Convert.ToInt32(Keys.F11))
+                specifiedKeys.Add(Convert.ToInt32(Keys.F19))
                 specifiedKeys.Add(Convert.ToInt32(239))
                 specifiedKeys.Add(Convert.ToInt32(240))
                 specifiedKeys.Add(Convert.ToInt32(242))
