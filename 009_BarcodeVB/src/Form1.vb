@@ -47,7 +47,7 @@ Partial Public Class Form1
             MessageBox.Show("Barcode is not found!")
         Else
             ' Only these two scanner types get the light controls and the RAW data option.
-            If CInt(hwOpts.Barcode) = CInt(HW_TYPE_BARCODE.BARCODE_MOTO_2D) Or CInt(hwOpts.Barcode) = CInt(HW_TYPE_BARCODE.BARCODE_NEWLAND_2D) Then
+            If hwOpts.Barcode = HW_TYPE_BARCODE.BARCODE_MOTO_2D Or hwOpts.Barcode = HW_TYPE_BARCODE.BARCODE_NEWLAND_2D Then
                 Debug.WriteLine(">>> Form1_Load is2DScanner true")
                 is2DScanner = True
             Else
