@@ -205,13 +205,13 @@ Partial Public Class Form1
         ' -1 and Substring throws.
         Dim lvData As String = New String(Chr(0), 4097)
         Dim lvType As String = New [String](Chr(0), 4097)
-        Dim lvTypeName As [String] = New [String](Chr(0), 11)
+        Dim lvSymbologyId As [String] = New [String](Chr(0), 11)
         If barcode Is Nothing Then
             Return
         End If
 
         If (chkRaw.Checked) Then
-            Dim ret = barcode.GetBarcodeRawData(bytes, count, lvType, lvTypeName)
+            Dim ret = barcode.GetBarcodeRawData(bytes, count, lvType, lvSymbologyId)
             lvData = String.Empty
             i = 0
             While (i < count)
@@ -223,12 +223,12 @@ Partial Public Class Form1
         Else
 
             Debug.WriteLine(">> GetBarcodeData Start")
-            barcode.GetBarcodeData(lvData, lvType, lvTypeName)
+            barcode.GetBarcodeData(lvData, lvType, lvSymbologyId)
             Debug.WriteLine("<<< GetBarcodeData End")
 
             lvData = lvData.Substring(0, lvData.IndexOf(Chr(0)))
             lvType = lvType.Substring(0, lvType.IndexOf(Chr(0)))
-            lvTypeName = lvTypeName.Substring(0, lvTypeName.IndexOf(Chr(0)))
+            lvSymbologyId = lvSymbologyId.Substring(0, lvSymbologyId.IndexOf(Chr(0)))
 
         End If
 
