@@ -244,8 +244,7 @@ Partial Public Class Form1
         If chkVibrator.Checked Then
             ' The vibrator routine sleeps 250 ms, so it runs on the thread pool to keep this
             ' callback from waiting.
-            Dim callback As WaitCallback = New WaitCallback(AddressOf vibratorCallbackProc)
-            ThreadPool.QueueUserWorkItem(callback)
+            ThreadPool.QueueUserWorkItem(New WaitCallback(AddressOf vibratorCallbackProc))
         End If
         If chkSound.Checked Then
             Utils.PlaySound("\Windows\Success.wav")
