@@ -52,14 +52,11 @@ namespace GPS
 
             bool Result = false;
             int MsgSize = 0;
-            byte SyncChar1, SyncChar2, CK_A = 0, CK_B = 0;
+            byte CK_A = 0, CK_B = 0;
             byte[] Buffer = new byte[30];
                 
-            SyncChar1 = SYNC_CHAR1;
-            SyncChar2 = SYNC_CHAR2;
-
-            Buffer[MsgSize++] = SyncChar1;
-            Buffer[MsgSize++] = SyncChar2;
+            Buffer[MsgSize++] = SYNC_CHAR1;
+            Buffer[MsgSize++] = SYNC_CHAR2;
             Buffer[MsgSize++] = (byte)(CFG_ID_GET & 0xff);
             Buffer[MsgSize++] = (byte)(CFG_ID_GET >> 8);
             // A zero-length payload makes this a poll, giving 6 header bytes plus 2 checksum bytes
