@@ -61,8 +61,8 @@ namespace GPS
             Buffer[MsgSize++] = (byte)(CFG_ID_GET >> 8);
             // A zero-length payload makes this a poll, giving 6 header bytes plus 2 checksum bytes
             // = 8 bytes.
-            Buffer[MsgSize++] = (byte)(0);
-            Buffer[MsgSize++] = (byte)(0);
+            Buffer[MsgSize++] = 0;
+            Buffer[MsgSize++] = 0;
             
             mkCheckSum(Buffer, MsgSize, ref CK_A, ref CK_B);
             Buffer[MsgSize++] =CK_A;
