@@ -47,7 +47,7 @@ Partial Public Class Form1
             MessageBox.Show("Barcode is not found!")
         Else
             ' Only these two scanner types get the light controls and the RAW data option.
-            If CInt(hwOpts.Barcode) = CInt(HW_TYPE_BARCODE.BARCODE_MOTO_2D) Or CInt(hwOpts.Barcode) = CInt(HW_TYPE_BARCODE.BARCODE_NEWLAND_2D) Then
+            If hwOpts.Barcode = HW_TYPE_BARCODE.BARCODE_MOTO_2D Or hwOpts.Barcode = HW_TYPE_BARCODE.BARCODE_NEWLAND_2D Then
                 Debug.WriteLine(">>> Form1_Load is2DScanner true")
                 is2DScanner = True
             Else
@@ -56,9 +56,9 @@ Partial Public Class Form1
             End If
             Dim hwnd = Utils.FindWindow(BarcodeEmulatorInfo.WindowClass, BarcodeEmulatorInfo.WindowTitle)
             If hwnd <> IntPtr.Zero Then
-                ' &H111 is WM_COMMAND. Sending the emulator's close ID shuts it down before this
+                ' Sending the emulator's close ID shuts it down before this
                 ' form opens the scanner.
-                Utils.SendMessage(hwnd, &H111, BarcodeEmulatorInfo.CloseID, 0)
+                Utils.SendMessage(hwnd, Utils.WM_COMMAND, BarcodeEmulatorInfo.CloseID, 0)
             End If
 
             barcode = New BarcodeApi()
@@ -71,12 +71,12 @@ Partial Public Class Form1
                 ' These are the trigger key values matched in OnKeyDown and OnKeyUp. They are
                 ' stored as Int32 so that Contains(e.KeyValue) finds them.
                 specifiedKeys = New ArrayList()
-                specifiedKeys.Add(Convert.ToInt32(118))
-                specifiedKeys.Add(Convert.ToInt32(119))
-                specifiedKeys.Add(Convert.ToInt32(120))
-                specifiedKeys.Add(Convert.ToInt32(121))
-                specifiedKeys.Add(Convert.ToInt32(122))
-                specifiedKeys.Add(Convert.ToInt32(130))
+                specifiedKeys.Add(Convert.ToInt32(Keys.F7))
+                specifiedKeys.Add(Convert.ToInt32(Keys.F8))
+                specifiedKeys.Add(Convert.ToInt32(Keys.F9))
+                specifiedKeys.Add(Convert.ToInt32(Keys.F10))
+                specifiedKeys.Add(Convert.ToInt32(Keys.F11))
+                specifiedKeys.Add(Convert.ToInt32(Keys.F19))
                 specifiedKeys.Add(Convert.ToInt32(239))
                 specifiedKeys.Add(Convert.ToInt32(240))
                 specifiedKeys.Add(Convert.ToInt32(242))
@@ -205,13 +205,13 @@ Partial Public Class Form1
         ' -1 and Substring throws.
         Dim lvData As String = New String(Chr(0), 4097)
         Dim lvType As String = New [String](Chr(0), 4097)
-        Dim lvTypeName As [String] = New [String](Chr(0), 11)
+        Dim lvSymbologyId As [String] = New [String](Chr(0), 11)
         If barcode Is Nothing Then
             Return
         End If
 
         If (chkRaw.Checked) Then
-            Dim ret = barcode.GetBarcodeRawData(bytes, count, lvType, lvTypeName)
+            Dim ret = barcode.GetBarcodeRawData(bytes, count, lvType, lvSymbologyId)
             lvData = String.Empty
             i = 0
             While (i < count)
@@ -223,12 +223,12 @@ Partial Public Class Form1
         Else
 
             Debug.WriteLine(">> GetBarcodeData Start")
-            barcode.GetBarcodeData(lvData, lvType, lvTypeName)
+            barcode.GetBarcodeData(lvData, lvType, lvSymbologyId)
             Debug.WriteLine("<<< GetBarcodeData End")
 
             lvData = lvData.Substring(0, lvData.IndexOf(Chr(0)))
             lvType = lvType.Substring(0, lvType.IndexOf(Chr(0)))
-            lvTypeName = lvTypeName.Substring(0, lvTypeName.IndexOf(Chr(0)))
+            lvSymbologyId = lvSymbologyId.Substring(0, lvSymbologyId.IndexOf(Chr(0)))
 
         End If
 
@@ -244,8 +244,7 @@ Partial Public Class Form1
         If chkVibrator.Checked Then
             ' The vibrator routine sleeps 250 ms, so it runs on the thread pool to keep this
             ' callback from waiting.
-            Dim callback As WaitCallback = New WaitCallback(AddressOf vibratorCallbackProc)
-            ThreadPool.QueueUserWorkItem(callback)
+            ThreadPool.QueueUserWorkItem(New WaitCallback(AddressOf vibratorCallbackProc))
         End If
         If chkSound.Checked Then
             Utils.PlaySound("\Windows\Success.wav")
