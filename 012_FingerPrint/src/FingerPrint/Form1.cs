@@ -18,7 +18,7 @@ namespace FingerPrint
         /// </summary>
         private NFingerPrintApi.FPR_RESULT result = NFingerPrintApi.FPR_RESULT.FPR_CANNOT_OPEN;
         
-        private Timer timer_Registrion = null;
+        private Timer timer_Registration = null;
         private Timer timer_Authentication = null;
 
         public Form1()
@@ -105,7 +105,7 @@ namespace FingerPrint
                             // and Closing check them for null, but the register and auth handlers
                             // do not.
                             timer_Authentication = new Timer();
-                            timer_Registrion = new Timer();
+                            timer_Registration = new Timer();
                         }
                     }
                 }
@@ -119,7 +119,7 @@ namespace FingerPrint
         private void Form1_Closing(object sender, System.ComponentModel.CancelEventArgs e)
         {
             if (timer_Authentication != null) timer_Authentication.Enabled = false;
-            if (timer_Registrion != null) timer_Registrion.Enabled = false;
+            if (timer_Registration != null) timer_Registration.Enabled = false;
 
             if (this.fingerPrint != null)
             {
@@ -152,7 +152,7 @@ namespace FingerPrint
             this.textBoxIdCount.Text = countResult == NFingerPrintApi.FPR_RESULT.FPR_OK ? string.Format("{0:D}", count) : "";
         }
 
-        private void timer_Registrion_Tick(object sender, EventArgs e)
+        private void timer_Registration_Tick(object sender, EventArgs e)
         {
             // Called every 250 ms until the reader reports a registration result. Any result other
             // than FPR_OK means it is still pending, and the timer keeps running.
@@ -166,8 +166,8 @@ namespace FingerPrint
 
             // The handler is unhooked here because buttonRegist_Click adds it again on every
             // start.
-            this.timer_Registrion.Tick -= new EventHandler(timer_Registrion_Tick);
-            timer_Registrion.Enabled = false;
+            this.timer_Registration.Tick -= new EventHandler(timer_Registration_Tick);
+            timer_Registration.Enabled = false;
             // A byte is never negative, so only the upper bound has any effect. IDs outside 0 to 9
             // count as a failed registration.
             if ((id >= 0) && (id <= 9))
@@ -201,12 +201,12 @@ namespace FingerPrint
             else
             {
                 SetStatusText("Wait...");
-                this.timer_Registrion.Interval = 250;
+                this.timer_Registration.Interval = 250;
                 // Unhooked first, so a click while a registration is pending or after a Cancel
                 // leaves one subscription.
-                this.timer_Registrion.Tick -= new EventHandler(timer_Registrion_Tick);
-                this.timer_Registrion.Tick += new EventHandler(timer_Registrion_Tick);
-                this.timer_Registrion.Enabled = true;
+                this.timer_Registration.Tick -= new EventHandler(timer_Registration_Tick);
+                this.timer_Registration.Tick += new EventHandler(timer_Registration_Tick);
+                this.timer_Registration.Enabled = true;
             }
         }
 
@@ -309,7 +309,7 @@ namespace FingerPrint
             if (fingerPrint == null) return;
 
             if (this.timer_Authentication != null) this.timer_Authentication.Enabled = false;
-            if (this.timer_Registrion != null) this.timer_Registrion.Enabled = false;
+            if (this.timer_Registration != null) this.timer_Registration.Enabled = false;
             this.result = this.fingerPrint.Cancel();
             this.SetStatusText("");
         }
