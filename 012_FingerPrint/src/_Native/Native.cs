@@ -64,11 +64,11 @@ namespace _Native
             {
                 if (Utils.IsWinCE)
                 {
-                    return (uint)40011;     //IDM_CLOSE
+                    return 40011;     //IDM_CLOSE
                 }
                 else
                 {
-                    return (uint)40001;     //IDM_CLOSE
+                    return 40001;     //IDM_CLOSE
                 }
             }
         }
