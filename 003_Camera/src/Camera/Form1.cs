@@ -125,17 +125,17 @@ namespace Camera
 
             // Minimum and Maximum are set before Value so the default always falls inside the
             // sensor's range.
-            nudContrast.Minimum = (decimal)sensorCapabilities.Contrast.ContrastMin;
-            nudContrast.Maximum = (decimal)sensorCapabilities.Contrast.ContrastMax;
-            nudContrast.Value = (decimal)sensorCapabilities.Contrast.ContrastDefault;
+            nudContrast.Minimum = sensorCapabilities.Contrast.ContrastMin;
+            nudContrast.Maximum = sensorCapabilities.Contrast.ContrastMax;
+            nudContrast.Value = sensorCapabilities.Contrast.ContrastDefault;
 
-            nudSaturation.Minimum = (decimal)sensorCapabilities.Saturation.SaturationMin;
-            nudSaturation.Maximum = (decimal)sensorCapabilities.Saturation.SaturationMax;
-            nudSaturation.Value = (decimal)sensorCapabilities.Saturation.SaturationDefault;
+            nudSaturation.Minimum = sensorCapabilities.Saturation.SaturationMin;
+            nudSaturation.Maximum = sensorCapabilities.Saturation.SaturationMax;
+            nudSaturation.Value = sensorCapabilities.Saturation.SaturationDefault;
 
-            nudBrightness.Minimum = (decimal)sensorCapabilities.Brightness.BrightMin;
-            nudBrightness.Maximum = (decimal)sensorCapabilities.Brightness.BrightMax;
-            nudBrightness.Value = (decimal)sensorCapabilities.Brightness.BrightDefault;
+            nudBrightness.Minimum = sensorCapabilities.Brightness.BrightMin;
+            nudBrightness.Maximum = sensorCapabilities.Brightness.BrightMax;
+            nudBrightness.Value = sensorCapabilities.Brightness.BrightDefault;
 
 			// Handlers are attached only after the initial values are set, so filling the controls
 			// does not send settings to the camera.
