@@ -28,8 +28,7 @@ namespace MSR
 
 		protected override void Dispose(bool disposing)
 		{
-			bool flag = disposing && components != null;
-			if (flag)
+			if (disposing && components != null)
 			{
 				components.Dispose();
 			}
@@ -76,8 +75,7 @@ namespace MSR
 			base.Text = "MSR Example";
 			base.MinimizeBox = false;
 			base.MaximizeBox = false;
-			bool isWinCE = Utils.IsWinCE;
-			if (isWinCE)
+			if (Utils.IsWinCE)
 			{
 				Menu = null;
 				tbxData.Location = new System.Drawing.Point(0, 0);
@@ -87,8 +85,7 @@ namespace MSR
 			sysSvc.GetHardwareOptions(ref hW_OPTIONS);
 			// A zero MSR entry in the hardware options is treated as no reader; msr then stays
 			// null, and the button and Closing handlers skip it.
-			bool flag = hW_OPTIONS.MSR == (NSysSvcApi.HW_TYPE_MSR)0;
-			if (flag)
+			if (hW_OPTIONS.MSR == (NSysSvcApi.HW_TYPE_MSR)0)
 			{
 				MessageBox.Show("MSR is not found!");
 				return;
@@ -97,8 +94,7 @@ namespace MSR
 			// The callback is set before Open so that no result can arrive without a handler.
 			msr.SetCallback(new NMsrApi.MsrApi.MSRCALLBACK(msrCallbackProc));
 			var msrResult = msr.Open();
-			bool flag2 = msrResult == (NMsrApi.MSR_RESULT)0;
-			if (!flag2)
+			if (msrResult != (NMsrApi.MSR_RESULT)0)
 			{
 				MessageBox.Show("Open : " + msrResult.ToString());
 				// On a failed Open, msr stays non-null but not opened; the button checks IsOpened
@@ -110,15 +106,13 @@ namespace MSR
 		{
 			// Any read in progress is cancelled before Close, and both fields are nulled so a
 			// second Closing does nothing.
-			bool flag = msr != null;
-			if (flag)
+			if (msr != null)
 			{
 				msr.CancelReadCard();
 				msr.Close();
 				msr = null;
 			}
-			bool flag2 = sysSvc != null;
-			if (flag2)
+			if (sysSvc != null)
 			{
 				sysSvc.Dispose();
 				sysSvc = null;
@@ -143,34 +137,29 @@ namespace MSR
 						string text3 = string.Empty;
 						// The button text is reset only when GetData succeeds, so a failure here
 						// leaves it at "CancelRead".
-						bool flag = msr.GetData(ref szData, ref szData2, ref szData3, ref text3) == (NMsrApi.MSR_RESULT)0;
-						if (flag)
+						if (msr.GetData(ref szData, ref szData2, ref szData3, ref text3) == (NMsrApi.MSR_RESULT)0)
 						{
 							text = "[Track1] \r\n";
-							bool flag2 = !string.IsNullOrEmpty(szData);
-							if (flag2)
+							if (!string.IsNullOrEmpty(szData))
 							{
 								text += szData;
 								text += "\r\n\r\n";
 							}
 							text += "[Track2] \r\n";
-							bool flag3 = !string.IsNullOrEmpty(szData2);
-							if (flag3)
+							if (!string.IsNullOrEmpty(szData2))
 							{
 								text += szData2;
 								text += "\r\n\r\n";
 							}
 							text += "[Track3] \r\n";
-							bool flag4 = !string.IsNullOrEmpty(szData3);
-							if (flag4)
+							if (!string.IsNullOrEmpty(szData3))
 							{
 								text += szData3;
 								text += "\r\n\r\n";
 							}
 							// The display and success sound change only when at least one track
 							// holds data; with three empty tracks the old text stays.
-							bool flag5 = !string.IsNullOrEmpty(szData) || !string.IsNullOrEmpty(szData2) || !string.IsNullOrEmpty(szData3);
-							if (flag5)
+							if (!string.IsNullOrEmpty(szData) || !string.IsNullOrEmpty(szData2) || !string.IsNullOrEmpty(szData3))
 							{
 								Utils.PlaySound("\\Windows\\Success.wav");
 								tbxData.Text = text;
@@ -193,11 +182,9 @@ namespace MSR
 		}
 		private void btnStartCancel_Click(object sender, System.EventArgs e)
 		{
-			bool flag = msr == null;
-			if (!flag)
+			if (msr != null)
 			{
-				bool flag2 = !msr.IsOpened();
-				if (flag2)
+				if (!msr.IsOpened())
 				{
 					MessageBox.Show("MSR is not opened");
 				}
@@ -206,12 +193,10 @@ namespace MSR
 					var msrResult = (NMsrApi.MSR_RESULT)6;
 					// The button caption is the only record of whether a read is running, so these
 					// literals must match the ones set elsewhere.
-					bool flag3 = btnStartCancel.Text.Equals("StartRead");
-					if (flag3)
+					if (btnStartCancel.Text.Equals("StartRead"))
 					{
 						msrResult = msr.StartReadCard();
-						bool flag4 = msrResult == (NMsrApi.MSR_RESULT)0;
-						if (flag4)
+						if (msrResult == (NMsrApi.MSR_RESULT)0)
 						{
 							tbxData.Text = string.Empty;
 							btnStartCancel.Text = "CancelRead";
@@ -225,8 +210,7 @@ namespace MSR
 					else
 					{
 						msrResult = msr.CancelReadCard();
-						bool flag5 = msrResult == (NMsrApi.MSR_RESULT)0;
-						if (flag5)
+						if (msrResult == (NMsrApi.MSR_RESULT)0)
 						{
 							btnStartCancel.Text = "StartRead";
 						}
