@@ -85,7 +85,7 @@ namespace MSR
 			sysSvc.GetHardwareOptions(ref hW_OPTIONS);
 			// A zero MSR entry in the hardware options is treated as no reader; msr then stays
 			// null, and the button and Closing handlers skip it.
-			if (hW_OPTIONS.MSR == (NSysSvcApi.HW_TYPE_MSR)0)
+			if (hW_OPTIONS.MSR == NSysSvcApi.HW_TYPE_MSR.NONE)
 			{
 				MessageBox.Show("MSR is not found!");
 				return;
