@@ -81,11 +81,11 @@ namespace MSR
 				tbxData.Location = new System.Drawing.Point(0, 0);
 			}
 			sysSvc = new NSysSvcApi.SysSvcApi();
-			NSysSvcApi.HW_OPTIONS hW_OPTIONS = default(NSysSvcApi.HW_OPTIONS);
-			sysSvc.GetHardwareOptions(ref hW_OPTIONS);
+			NSysSvcApi.HW_OPTIONS hw_options = default(NSysSvcApi.HW_OPTIONS);
+			sysSvc.GetHardwareOptions(ref hw_options);
 			// A zero MSR entry in the hardware options is treated as no reader; msr then stays
 			// null, and the button and Closing handlers skip it.
-			if (hW_OPTIONS.MSR == NSysSvcApi.HW_TYPE_MSR.NONE)
+			if (hw_options.MSR == NSysSvcApi.HW_TYPE_MSR.NONE)
 			{
 				MessageBox.Show("MSR is not found!");
 				return;
