@@ -134,10 +134,10 @@ namespace MSR
 						string szData2 = string.Empty;
 						string szData3 = string.Empty;
 						string text2 = string.Empty;
-						string text3 = string.Empty;
+						string szData4 = string.Empty;
 						// The button text is reset only when GetData succeeds, so a failure here
 						// leaves it at "CancelRead".
-						if (msr.GetData(ref szData, ref szData2, ref szData3, ref text3) == (NMsrApi.MSR_RESULT)0)
+						if (msr.GetData(ref szData, ref szData2, ref szData3, ref szData4) == (NMsrApi.MSR_RESULT)0)
 						{
 							text = "[Track1] \r\n";
 							if (!string.IsNullOrEmpty(szData))
