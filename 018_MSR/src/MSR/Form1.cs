@@ -133,7 +133,6 @@ namespace MSR
 						string szData = string.Empty;
 						string szData2 = string.Empty;
 						string szData3 = string.Empty;
-						string text2 = string.Empty;
 						string szData4 = string.Empty;
 						// The button text is reset only when GetData succeeds, so a failure here
 						// leaves it at "CancelRead".
