@@ -404,10 +404,9 @@ namespace SmartCard
         static void Main()
         {
             // Run Only One
-            IntPtr FormHandle = Utils.FindWindow( "#NETCF_AGL_BASE_", "SmartCard Example");
+            IntPtr FormHandle = Utils.FindWindow( Utils.NETCF_WND_CLASS_NAME, Form1.title);
             // Allows only one instance. If a window with this class and title already exists, it
-            // is brought to the front and this process exits. The title must stay equal to
-            // Form1.title.
+            // is brought to the front and this process exits.
             if (FormHandle != IntPtr.Zero)
             {
                 Utils.SetForegroundWindow(FormHandle);
