@@ -340,7 +340,7 @@ namespace SmartCard
             Byte[] pRxData = new Byte[1024];
             uint RxLen = 0;
             uint nIndex=0;
-            string strString = string.Empty;
+            string strData = string.Empty;
             ClearStateError();
 
             result = smartCard.TransferBlock( Convert.ToByte( cmbSlot.SelectedIndex),
@@ -353,15 +353,15 @@ namespace SmartCard
             }
             else
             {
-                strString = "RxData : ";			
+                strData = "RxData : ";			
                 // Only the RxLen bytes the card returned are shown, in the same hex format as the
                 // ATR.
                 for( nIndex = 0; nIndex < RxLen; nIndex++ )
                 {
-                    strString += pRxData[nIndex].ToString("X2") + " ";
+                    strData += pRxData[nIndex].ToString("X2") + " ";
                 }
                 txtData.Text = "";
-                txtData.Text = strString;
+                txtData.Text = strData;
                 SetStateError( Status, Error );
             }
 
@@ -375,7 +375,7 @@ namespace SmartCard
             // Byte 0 holds the library version and byte 1 the firmware version, each as a
             // major/minor pair of nibbles.
             Byte[] pFwVersion = new Byte[2];
-            string strString = "";
+            string strVersion = "";
             ClearStateError();
 
             result = smartCard.GetFWVersion( Convert.ToByte( cmbSlot.SelectedIndex),
@@ -389,9 +389,9 @@ namespace SmartCard
 			
             // The high nibble is the major version and the low nibble the minor. For example, 0x23
             // displays as "2.3".
-            strString = "Library(" + Convert.ToString(pFwVersion[0] >> 4) + "." + Convert.ToString(pFwVersion[0] & 0x0f) + ") Firmware(" + Convert.ToString(pFwVersion[1] >> 4) + "." + Convert.ToString(pFwVersion[1] & 0x0f) + ")";
+            strVersion = "Library(" + Convert.ToString(pFwVersion[0] >> 4) + "." + Convert.ToString(pFwVersion[0] & 0x0f) + ") Firmware(" + Convert.ToString(pFwVersion[1] >> 4) + "." + Convert.ToString(pFwVersion[1] & 0x0f) + ")";
             txtData.Text = "";
-            txtData.Text = strString;
+            txtData.Text = strVersion;
             SetStateError( Status, Error );
         }
         #endregion
