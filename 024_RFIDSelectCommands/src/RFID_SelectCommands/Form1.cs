@@ -83,7 +83,7 @@ namespace RFID_SelectCommands
             cbxSession.Items.Add(NRfidApi.SESSION_TYPE.SESSION_TYPE_1.ToString());
             cbxSession.Items.Add(NRfidApi.SESSION_TYPE.SESSION_TYPE_2.ToString());
             cbxSession.Items.Add(NRfidApi.SESSION_TYPE.SESSION_TYPE_3.ToString());
-            // Item order must match the index switch in getSesstion.
+            // Item order must match the index switch in getSession.
             cbxSession.SelectedIndex = 0;
             //target
             cbxTarget.Items.Add(NRfidApi.INVENTORIED_STATE.INVENTORIED_STATE_A.ToString());
@@ -103,7 +103,7 @@ namespace RFID_SelectCommands
 				rfid = null ;
 			}
 		}
-        public SESSION_TYPE getSesstion()
+        public SESSION_TYPE getSession()
         {
             // An index of -1 (nothing selected) or out of range falls back to session 0.
             switch (cbxSession.SelectedIndex)
@@ -222,7 +222,7 @@ namespace RFID_SelectCommands
             listBox1.Items.Clear();
             // Target and session are set on the reader before any read mode is started.
             rfid.InventoryTarget = (INVENTORIED_STATE)getTarget();
-            rfid.Session = (SESSION_TYPE)getSesstion();
+            rfid.Session = (SESSION_TYPE)getSession();
 
             if (radioNone.Checked == true)
             {
