@@ -75,7 +75,7 @@ namespace RFID_SelectCommands
             this.btnStop.Size = new System.Drawing.Size(112, 28);
             this.btnStop.TabIndex = 13;
             this.btnStop.Text = "Stop";
-            this.btnStop.Click += new System.EventHandler(this.btnRead_Click);
+            this.btnStop.Click += new System.EventHandler(this.btnStop_Click);
             // 
             // radioNone
             // 

@@ -330,7 +330,7 @@ namespace RFID_SelectCommands
         /// <summary>
         /// Handler of the Stop button; it halts a running read.
         /// </summary>
-        private void btnRead_Click(object sender, EventArgs e)
+        private void btnStop_Click(object sender, EventArgs e)
         {
             if (rfid == null) return;
             rfid.Stop();
