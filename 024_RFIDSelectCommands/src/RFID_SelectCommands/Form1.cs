@@ -176,7 +176,7 @@ namespace RFID_SelectCommands
             if (string.IsNullOrEmpty(str)) return false;
             if (str.Length % 2 != 0) return false;
 
-            int ncnt = ((int)(str.Length / 2));
+            int ncnt = str.Length / 2;
             int hstart = 0;
             string hstr = string.Empty;
 
@@ -221,8 +221,8 @@ namespace RFID_SelectCommands
 
             listBox1.Items.Clear();
             // Target and session are set on the reader before any read mode is started.
-            rfid.InventoryTarget = (INVENTORIED_STATE)getTarget();
-            rfid.Session = (SESSION_TYPE)getSession();
+            rfid.InventoryTarget = getTarget();
+            rfid.Session = getSession();
 
             if (radioNone.Checked == true)
             {
@@ -269,7 +269,7 @@ namespace RFID_SelectCommands
                 // Fixed 32 byte buffer; bytes beyond the pattern stay zero and only nBits of it
                 // are matched.
                 MaskParamsEx.MaskPattern = new byte[32];
-                for (int i = 0; i < (int)(pat1.Length / 2); i++)
+                for (int i = 0; i < pat1.Length / 2; i++)
                 {
                     MaskParamsEx.MaskPattern[i] = Convert.ToByte(pat1.Substring(i * 2, 2), 16);
                 }
@@ -297,7 +297,7 @@ namespace RFID_SelectCommands
                 SelMaskParams[0].Bits = (uint)((pat1.Length / 2) * 8);
                 SelMaskParams[0].OffSet = 16;
                 SelMaskParams[0].MaskPattern = new byte[32];
-                for (i = 0; i < (int)(pat1.Length / 2); i++)
+                for (i = 0; i < pat1.Length / 2; i++)
                 {
                     SelMaskParams[0].MaskPattern[i] = Convert.ToByte(pat1.Substring(i * 2, 2), 16);
                 }
@@ -308,7 +308,7 @@ namespace RFID_SelectCommands
                 SelMaskParams[1].Bits = (uint)((pat2.Length / 2) * 8);
                 SelMaskParams[1].OffSet = 16;
                 SelMaskParams[1].MaskPattern = new byte[32];
-                for (i = 0; i < (int)(pat2.Length / 2); i++)
+                for (i = 0; i < pat2.Length / 2; i++)
                 {
                     SelMaskParams[1].MaskPattern[i] = Convert.ToByte(pat2.Substring(i * 2, 2), 16);
                 }
