@@ -77,33 +77,33 @@ namespace RFID_GetEPCValueOfAccessedTag {
 
 		public void rfidCallbackProc(RFIDCALLBACKDATA cbData)
 		{
-			string temp = new string(new char[1024]);
-			string temp2 = string.Empty;
+			string buf = new string(new char[1024]);
+			string resultStr = string.Empty;
 			// The form's closing handler sets rfid to null after closing the reader, so a callback
 			// that arrives late is dropped here.
 			if (rfid == null) return;
-			rfid.GetResult(temp, cbData.CallbackType, cbData.wParam, cbData.lParam);
+			rfid.GetResult(buf, cbData.CallbackType, cbData.wParam, cbData.lParam);
 			// The reader fills the buffer as a C string, so only the text before the first NUL is
 			// kept.
-			temp2 = temp.Substring(0, temp.IndexOf('\0'));
+			resultStr = buf.Substring(0, buf.IndexOf('\0'));
 			// Any callback ends a background read, so the button goes back from "Stop" to its
 			// start label.
 			if(btnAccess.Text.Equals("Stop")) btnAccess.Text = "Access(Read)";
 			if (cbData.CallbackType == RFID_CALLBACK_TYPE.RFID_CALLBACK_ASYNC_RESULT)
 			{
-				AddString("AccessedData : " + temp2);
+				AddString("AccessedData : " + resultStr);
 				if (chkGetEPC.Checked)
 				{
-					rfid.GetAccessedEPC(temp);
-					temp2 = temp.Substring(0, temp.IndexOf('\0'));
-					AddString("AccessedEPC : " + temp2);
+					rfid.GetAccessedEPC(buf);
+					resultStr = buf.Substring(0, buf.IndexOf('\0'));
+					AddString("AccessedEPC : " + resultStr);
 				}
 			}
 			else
 			{
 				// Plain "Success" or "OK" replies are not listed; only other replies are shown.
-				if ((temp2.Equals("Success") || temp2.Equals("OK")) == false)
-					AddString("Reply : " + temp2);
+				if ((resultStr.Equals("Success") || resultStr.Equals("OK")) == false)
+					AddString("Reply : " + resultStr);
 			}
 		}
 
