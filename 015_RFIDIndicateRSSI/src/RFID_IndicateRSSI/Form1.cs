@@ -79,11 +79,11 @@ namespace RFID_IndicateRSSI
         {
             // A 1024-character buffer for GetResult to fill; the text is taken up to the first
             // '\0', so the buffer must contain one or IndexOf gives -1 and Substring throws.
-            string resultname = new String(new char[1024]);
+            string resultbuf = new String(new char[1024]);
 			string resultstr = String.Empty;
 
-            rfid.GetResult(resultname, cbData.CallbackType, cbData.wParam, cbData.lParam);
-			resultstr = resultname.Substring(0, resultname.IndexOf('\0'));
+            rfid.GetResult(resultbuf, cbData.CallbackType, cbData.wParam, cbData.lParam);
+			resultstr = resultbuf.Substring(0, resultbuf.IndexOf('\0'));
             AddString(resultstr);
 
             // The callback function notifies an error of RFID.
