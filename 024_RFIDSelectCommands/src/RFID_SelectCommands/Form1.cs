@@ -83,7 +83,7 @@ namespace RFID_SelectCommands
             cbxSession.Items.Add(NRfidApi.SESSION_TYPE.SESSION_TYPE_1.ToString());
             cbxSession.Items.Add(NRfidApi.SESSION_TYPE.SESSION_TYPE_2.ToString());
             cbxSession.Items.Add(NRfidApi.SESSION_TYPE.SESSION_TYPE_3.ToString());
-            // Item order must match the index switch in getSesstion.
+            // Item order must match the index switch in getSession.
             cbxSession.SelectedIndex = 0;
             //target
             cbxTarget.Items.Add(NRfidApi.INVENTORIED_STATE.INVENTORIED_STATE_A.ToString());
@@ -103,7 +103,7 @@ namespace RFID_SelectCommands
 				rfid = null ;
 			}
 		}
-        public SESSION_TYPE getSesstion()
+        public SESSION_TYPE getSession()
         {
             // An index of -1 (nothing selected) or out of range falls back to session 0.
             switch (cbxSession.SelectedIndex)
@@ -176,7 +176,7 @@ namespace RFID_SelectCommands
             if (string.IsNullOrEmpty(str)) return false;
             if (str.Length % 2 != 0) return false;
 
-            int ncnt = ((int)(str.Length / 2));
+            int ncnt = str.Length / 2;
             int hstart = 0;
             string hstr = string.Empty;
 
@@ -221,8 +221,8 @@ namespace RFID_SelectCommands
 
             listBox1.Items.Clear();
             // Target and session are set on the reader before any read mode is started.
-            rfid.InventoryTarget = (INVENTORIED_STATE)getTarget();
-            rfid.Session = (SESSION_TYPE)getSesstion();
+            rfid.InventoryTarget = getTarget();
+            rfid.Session = getSession();
 
             if (radioNone.Checked == true)
             {
@@ -269,7 +269,7 @@ namespace RFID_SelectCommands
                 // Fixed 32 byte buffer; bytes beyond the pattern stay zero and only nBits of it
                 // are matched.
                 MaskParamsEx.MaskPattern = new byte[32];
-                for (int i = 0; i < (int)(pat1.Length / 2); i++)
+                for (int i = 0; i < pat1.Length / 2; i++)
                 {
                     MaskParamsEx.MaskPattern[i] = Convert.ToByte(pat1.Substring(i * 2, 2), 16);
                 }
@@ -297,7 +297,7 @@ namespace RFID_SelectCommands
                 SelMaskParams[0].Bits = (uint)((pat1.Length / 2) * 8);
                 SelMaskParams[0].OffSet = 16;
                 SelMaskParams[0].MaskPattern = new byte[32];
-                for (i = 0; i < (int)(pat1.Length / 2); i++)
+                for (i = 0; i < pat1.Length / 2; i++)
                 {
                     SelMaskParams[0].MaskPattern[i] = Convert.ToByte(pat1.Substring(i * 2, 2), 16);
                 }
@@ -308,7 +308,7 @@ namespace RFID_SelectCommands
                 SelMaskParams[1].Bits = (uint)((pat2.Length / 2) * 8);
                 SelMaskParams[1].OffSet = 16;
                 SelMaskParams[1].MaskPattern = new byte[32];
-                for (i = 0; i < (int)(pat2.Length / 2); i++)
+                for (i = 0; i < pat2.Length / 2; i++)
                 {
                     SelMaskParams[1].MaskPattern[i] = Convert.ToByte(pat2.Substring(i * 2, 2), 16);
                 }
@@ -330,7 +330,7 @@ namespace RFID_SelectCommands
         /// <summary>
         /// Handler of the Stop button; it halts a running read.
         /// </summary>
-        private void btnRead_Click(object sender, EventArgs e)
+        private void btnStop_Click(object sender, EventArgs e)
         {
             if (rfid == null) return;
             rfid.Stop();
