@@ -49,7 +49,7 @@ Partial Public Class frmKill
         'They are default parameter for Kill operation use mask
         Dim pStrKillPassWord As String = Nothing
         'Take Kill password from the text box.
-        Dim killPWd As New RFIDMASKPARAMS
+        Dim mask As New RFIDMASKPARAMS
 
             If Not String.IsNullOrEmpty(tbxKillPassword.Text) Then
                 ' An empty password skips this check and the kill is still sent. A non-empty one
@@ -66,14 +66,14 @@ Partial Public Class frmKill
             ' The mask is filled only when a password was typed; otherwise KillTag gets a default
             ' RFIDMASKPARAMS.
             If Not String.IsNullOrEmpty(tbxKillPassword.Text) Then
-                killPWd.MemBank = MEM_BANK.RFID_3_MAX_EPC_PERM_MEMORY
-                killPWd.nOffSet = &H4
-                killPWd.MaskPattern = tbxTargetTag.Text.Trim()
+                mask.MemBank = MEM_BANK.RFID_3_MAX_EPC_PERM_MEMORY
+                mask.nOffSet = &H4
+                mask.MaskPattern = tbxTargetTag.Text.Trim()
             End If
 
             Me.btnKill.Enabled = False
             Cursor.Current = Cursors.WaitCursor
-        result = Form1.rfid.KillTag(True, pStrKillPassWord, False, killPWd)
+        result = Form1.rfid.KillTag(True, pStrKillPassWord, False, mask)
         Cursor.Current = Cursors.[Default]
         Me.btnKill.Enabled = True
         ' Every attempt is logged by its result name, success or not.
