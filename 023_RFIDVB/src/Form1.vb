@@ -39,11 +39,11 @@ Partial Public Class Form1
         End If
 
         sysService = New NSysSvcApi.SysSvcApi()
-        Dim BU_info As New NSysSvcApi.HW_OPTIONS()
-        sysService.GetHardwareOptions(BU_info)
+        Dim hwOptions As New NSysSvcApi.HW_OPTIONS()
+        sysService.GetHardwareOptions(hwOptions)
         ' Without UHF hardware, Load returns before rfid is created, so the button handlers return
         ' early on their rfid check.
-        If BU_info.UHF = NSysSvcApi.HW_TYPE_UHF.NONE Then
+        If hwOptions.UHF = NSysSvcApi.HW_TYPE_UHF.NONE Then
             sysService.Dispose()
             sysService = Nothing
             MessageBox.Show("RFID is not found!")
