@@ -132,26 +132,26 @@ Partial Public Class Form1
         If nPower = 0 Then _
             nPower = 300
 
-        Dim szTmp As String = nPower.ToString()
+        Dim szMaxPower As String = nPower.ToString()
         ' Keeps the first two digits of a three-digit MaxPwr, so 300 gives "30", 285 gives "28"
         ' and 270 gives "27". MaxPwr must have at least three digits, or Remove throws.
-        szTmp = szTmp.Remove(2, 1)
-        If szTmp = "30" Then
+        szMaxPower = szMaxPower.Remove(2, 1)
+        If szMaxPower = "30" Then
             For j As Integer = 25 To 30
                 comboBox3.Items.Add(j.ToString())
             Next
             m_nMaxPower = 30
-        ElseIf szTmp = "28" Then
+        ElseIf szMaxPower = "28" Then
             For j As Integer = 25 To 28
                 comboBox3.Items.Add(j.ToString())
             Next
             m_nMaxPower = 28
-        ElseIf szTmp = "27" Then
+        ElseIf szMaxPower = "27" Then
             For j As Integer = 25 To 27
                 comboBox3.Items.Add(j.ToString())
             Next
             m_nMaxPower = 27
-        ElseIf szTmp = "24" Then
+        ElseIf szMaxPower = "24" Then
             m_nMaxPower = 24
         Else
             For j As Integer = 25 To 30
@@ -162,7 +162,7 @@ Partial Public Class Form1
         ' PowerLevel is counted down from the maximum, so the combo shows m_nMaxPower minus it.
         ' With a maximum of 30 and a PowerLevel of 5, it shows 25.
         comboBox3.Text = (m_nMaxPower - rfid.PowerLevel).ToString()
-        Dim szTmp2 As String = rfid.FirmwareVersion
+        Dim szFirmwareVersion As String = rfid.FirmwareVersion
         numericUpDown1.Value = CDec(rfid.QValue)
 
         ' Set the callback function. When a command is started, the callback 
