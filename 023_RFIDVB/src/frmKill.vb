@@ -30,11 +30,11 @@ Partial Public Class frmKill
         Me.tbxTargetTag.Text = targetTag
         ' Sets the reader's operation time for this form only; frmKill_Closing puts it back to 0,
         ' so keep the two paired.
-        Form1.rfid.OperationTime = 3
+        Form1.rfid.OperationTime = Form1.ACCESS_TIME_SECONDS
     End Sub
 
     Private Sub frmKill_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles MyBase.Closing
-        Form1.rfid.OperationTime = 0
+        Form1.rfid.OperationTime = Form1.ACCESS_TIME_UNLIMITED
     End Sub
 
     Public Sub AddString(ByVal str As String)

@@ -55,12 +55,12 @@ Public Partial Class frmLock
     
         ' Form1.rfid is shared, so this value holds until the form closes, and Closing resets it
         ' to 0.
-        Form1.rfid.OperationTime = 3
+        Form1.rfid.OperationTime = Form1.ACCESS_TIME_SECONDS
 
     End Sub
     ' frmLock
     Private Sub frmLock_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
-        Form1.rfid.OperationTime = 0
+        Form1.rfid.OperationTime = Form1.ACCESS_TIME_UNLIMITED
     End Sub
     ' frmLock_Closing
 

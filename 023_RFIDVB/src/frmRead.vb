@@ -59,11 +59,11 @@ Public Partial Class frmRead
             cbxPreDefined.SelectedIndex = 0
 
             ' OperationTime stays 3 while this form is open, and Closing sets it back to 0.
-            Form1.rfid.OperationTime = 3
+            Form1.rfid.OperationTime = Form1.ACCESS_TIME_SECONDS
     End Sub
 
     Private Sub frmRead_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Form1.rfid.OperationTime = 0
+        Form1.rfid.OperationTime = Form1.ACCESS_TIME_UNLIMITED
     End Sub
 
     Public Sub AddString(ByVal str As String)

@@ -40,7 +40,7 @@ Public Class frmWrite
         Me.cbxWordPtr.SelectedIndex = 2
         Me.tbxWriteData.Text = "41424344"
         'Operation time
-        Form1.rfid.OperationTime = 3
+        Form1.rfid.OperationTime = Form1.ACCESS_TIME_SECONDS
     End Sub
 
     ''' <summary>
@@ -49,7 +49,7 @@ Public Class frmWrite
     ''' </summary>
     Private Sub frmWrite_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles Me.Closing
         'Operation  time
-        Form1.rfid.OperationTime = 0
+        Form1.rfid.OperationTime = Form1.ACCESS_TIME_UNLIMITED
     End Sub
 
 #Region "    Local Functions"
