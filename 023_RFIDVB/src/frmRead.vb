@@ -115,7 +115,7 @@ Public Partial Class frmRead
         Dim sAccPwd As String, returnData As String
         Dim mask As NRfidApi.RFIDMASKPARAMS
         ' EPC stays the bank if no list index from 0 to 3 is selected.
-        Dim MemB As NRfidApi.MEM_BANK = CType(49, NRfidApi.MEM_BANK)
+        Dim MemB As NRfidApi.MEM_BANK = NRfidApi.MEM_BANK.MEM_BANK_EPC
         Dim cAdr As UInt32 = 0, Len As UInt32 = 0
 
         sAccPwd = Nothing
@@ -125,19 +125,19 @@ Public Partial Class frmRead
 
         Select Case cbxMemBank.SelectedIndex
             Case 0
-                MemB = CType(48, NRfidApi.MEM_BANK)
+                MemB = NRfidApi.MEM_BANK.MEM_BANK_RESERVED
                 '"RESERVED":
                 Exit Select
             Case 1
-                MemB = CType(49, NRfidApi.MEM_BANK)
+                MemB = NRfidApi.MEM_BANK.MEM_BANK_EPC
                 '"EPC":
                 Exit Select
             Case 2
-                MemB = CType(50, NRfidApi.MEM_BANK)
+                MemB = NRfidApi.MEM_BANK.MEM_BANK_TID
                 '"TID":
                 Exit Select
             Case 3
-                MemB = CType(51, NRfidApi.MEM_BANK)
+                MemB = NRfidApi.MEM_BANK.MEM_BANK_USER
                 '"USER":
                 Exit Select
         End Select
@@ -162,7 +162,7 @@ Public Partial Class frmRead
         If Not String.IsNullOrEmpty(tbxTargetTag.Text) Then
             ' The target tag is matched against the EPC bank from offset 4. When the box is empty,
             ' the mask keeps its default values.
-            mask.MemBank = CType(49, NRfidApi.MEM_BANK)
+            mask.MemBank = NRfidApi.MEM_BANK.MEM_BANK_EPC
             mask.nOffSet = 4
             mask.MaskPattern = tbxTargetTag.Text.Trim()
         End If
