@@ -34,7 +34,6 @@ Public Partial Class frmRead
             cbxMemBank.SelectedIndex = 1
 
             i = 0
-            i = 0
             Do While i < 256
                 cbxWordPtr.Items.Add(i.ToString)
                 i += 1
