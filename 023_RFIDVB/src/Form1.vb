@@ -163,7 +163,7 @@ Partial Public Class Form1
         ' With a maximum of 30 and a PowerLevel of 5, it shows 25.
         comboBox3.Text = (m_nMaxPower - rfid.PowerLevel).ToString()
         Dim szFirmwareVersion As String = rfid.FirmwareVersion
-        numericUpDown1.Value = CDec(rfid.QValue)
+        numericUpDown1.Value = rfid.QValue
 
         ' Set the callback function. When a command is started, the callback 
         ' function will be excuted.
