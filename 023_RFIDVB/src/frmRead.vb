@@ -115,7 +115,7 @@ Public Partial Class frmRead
         Dim mask As NRfidApi.RFIDMASKPARAMS
         ' EPC stays the bank if no list index from 0 to 3 is selected.
         Dim MemB As NRfidApi.MEM_BANK = NRfidApi.MEM_BANK.MEM_BANK_EPC
-        Dim cAdr As UInt32 = 0, Len As UInt32 = 0
+        Dim wordPtr As UInt32 = 0, wordCnt As UInt32 = 0
 
         sAccPwd = Nothing
 
@@ -142,8 +142,8 @@ Public Partial Class frmRead
         End Select
 
         ' Both lists hold only decimal strings, so the conversion to UInteger succeeds.
-        cAdr = CType(cbxWordPtr.SelectedItem.ToString(), UInteger)
-        Len = CType(cbxWordCnt.SelectedItem.ToString(), UInteger)
+        wordPtr = CType(cbxWordPtr.SelectedItem.ToString(), UInteger)
+        wordCnt = CType(cbxWordCnt.SelectedItem.ToString(), UInteger)
         '----- Access Password -----
         If Not String.IsNullOrEmpty(tbxAccessPassword.Text) Then
             ' An empty password is allowed. Otherwise it must be exactly 8 characters, which the
@@ -170,7 +170,7 @@ Public Partial Class frmRead
         Cursor.Current = Cursors.WaitCursor
         ' ReadMemBank blocks the UI thread, so the button stays disabled and the wait cursor shows
         ' until it returns.
-        result = Form1.rfid.ReadMemBank(True, MemB, cAdr, Len, False, sAccPwd, mask, buff)
+        result = Form1.rfid.ReadMemBank(True, MemB, wordPtr, wordCnt, False, sAccPwd, mask, buff)
         Cursor.Current = Cursors.Default
         btnRead.Enabled = True
         If result = NRfidApi.RFID_RESULT.RFID_ERROR_SUCCESS Then
