@@ -21,9 +21,9 @@ Public Class frmWrite
         End If
 
         targetTag = _epc
-        Dim lengthbytes As Integer = 64
-        If targetTag.Length > lengthbytes Then
-            targetTag = targetTag.Substring(0, lengthbytes)
+        Dim maxlen As Integer = 64
+        If targetTag.Length > maxlen Then
+            targetTag = targetTag.Substring(0, maxlen)
         End If
         Me.tbxTargetTag.Text = targetTag
         Me.cbxMemBank.Items.Add("RESERVED")
