@@ -34,7 +34,6 @@ Public Partial Class frmRead
             cbxMemBank.SelectedIndex = 1
 
             i = 0
-            i = 0
             Do While i < 256
                 cbxWordPtr.Items.Add(i.ToString)
                 i += 1
@@ -59,11 +58,11 @@ Public Partial Class frmRead
             cbxPreDefined.SelectedIndex = 0
 
             ' OperationTime stays 3 while this form is open, and Closing sets it back to 0.
-            Form1.rfid.OperationTime = 3
+            Form1.rfid.OperationTime = Form1.ACCESS_TIME_SECONDS
     End Sub
 
     Private Sub frmRead_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Form1.rfid.OperationTime = 0
+        Form1.rfid.OperationTime = Form1.ACCESS_TIME_UNLIMITED
     End Sub
 
     Public Sub AddString(ByVal str As String)
@@ -115,8 +114,8 @@ Public Partial Class frmRead
         Dim sAccPwd As String, returnData As String
         Dim mask As NRfidApi.RFIDMASKPARAMS
         ' EPC stays the bank if no list index from 0 to 3 is selected.
-        Dim MemB As NRfidApi.MEM_BANK = CType(49, NRfidApi.MEM_BANK)
-        Dim cAdr As UInt32 = 0, Len As UInt32 = 0
+        Dim MemB As NRfidApi.MEM_BANK = NRfidApi.MEM_BANK.MEM_BANK_EPC
+        Dim wordPtr As UInt32 = 0, wordCnt As UInt32 = 0
 
         sAccPwd = Nothing
 
@@ -125,26 +124,26 @@ Public Partial Class frmRead
 
         Select Case cbxMemBank.SelectedIndex
             Case 0
-                MemB = CType(48, NRfidApi.MEM_BANK)
+                MemB = NRfidApi.MEM_BANK.MEM_BANK_RESERVED
                 '"RESERVED":
                 Exit Select
             Case 1
-                MemB = CType(49, NRfidApi.MEM_BANK)
+                MemB = NRfidApi.MEM_BANK.MEM_BANK_EPC
                 '"EPC":
                 Exit Select
             Case 2
-                MemB = CType(50, NRfidApi.MEM_BANK)
+                MemB = NRfidApi.MEM_BANK.MEM_BANK_TID
                 '"TID":
                 Exit Select
             Case 3
-                MemB = CType(51, NRfidApi.MEM_BANK)
+                MemB = NRfidApi.MEM_BANK.MEM_BANK_USER
                 '"USER":
                 Exit Select
         End Select
 
         ' Both lists hold only decimal strings, so the conversion to UInteger succeeds.
-        cAdr = CType(cbxWordPtr.SelectedItem.ToString(), UInteger)
-        Len = CType(cbxWordCnt.SelectedItem.ToString(), UInteger)
+        wordPtr = CType(cbxWordPtr.SelectedItem.ToString(), UInteger)
+        wordCnt = CType(cbxWordCnt.SelectedItem.ToString(), UInteger)
         '----- Access Password -----
         If Not String.IsNullOrEmpty(tbxAccessPassword.Text) Then
             ' An empty password is allowed. Otherwise it must be exactly 8 characters, which the
@@ -162,7 +161,7 @@ Public Partial Class frmRead
         If Not String.IsNullOrEmpty(tbxTargetTag.Text) Then
             ' The target tag is matched against the EPC bank from offset 4. When the box is empty,
             ' the mask keeps its default values.
-            mask.MemBank = CType(49, NRfidApi.MEM_BANK)
+            mask.MemBank = NRfidApi.MEM_BANK.MEM_BANK_EPC
             mask.nOffSet = 4
             mask.MaskPattern = tbxTargetTag.Text.Trim()
         End If
@@ -171,7 +170,7 @@ Public Partial Class frmRead
         Cursor.Current = Cursors.WaitCursor
         ' ReadMemBank blocks the UI thread, so the button stays disabled and the wait cursor shows
         ' until it returns.
-        result = Form1.rfid.ReadMemBank(True, MemB, cAdr, Len, False, sAccPwd, mask, buff)
+        result = Form1.rfid.ReadMemBank(True, MemB, wordPtr, wordCnt, False, sAccPwd, mask, buff)
         Cursor.Current = Cursors.Default
         btnRead.Enabled = True
         If result = NRfidApi.RFID_RESULT.RFID_ERROR_SUCCESS Then
