@@ -404,9 +404,10 @@ namespace SmartCard
         static void Main()
         {
             // Run Only One
-            IntPtr FormHandle = Utils.FindWindow( Utils.NETCF_WND_CLASS_NAME, Form1.title);
+            IntPtr FormHandle = Utils.FindWindow( "#NETCF_AGL_BASE_", "SmartCard Example");
             // Allows only one instance. If a window with this class and title already exists, it
-            // is brought to the front and this process exits.
+            // is brought to the front and this process exits. The title must stay equal to
+            // Form1.title.
             if (FormHandle != IntPtr.Zero)
             {
                 Utils.SetForegroundWindow(FormHandle);
