@@ -48,7 +48,7 @@ namespace RF900Demo
 
         #region Fields
         public bool DoInventory = false;
-        bool bStoped;
+        bool bStopped;
         Queue qTags;
         Hashtable htTags;
         AutoResetEvent areStartDeque;
@@ -394,11 +394,11 @@ namespace RF900Demo
             else
             {
                 // A non-inventory callback whose text starts "Multi Read Stop" is the only place
-                // that sets bStoped while a read is running; dequeProc and elapsedTimeProc exit on
+                // that sets bStopped while a read is running; dequeProc and elapsedTimeProc exit on
                 // it.
                 if (myResult.StartsWith("Multi Read Stop"))
                 {
-                    bStoped = true;
+                    bStopped = true;
                 }
             }
             return;
@@ -488,9 +488,9 @@ namespace RF900Demo
 
             TagInfo tagInfo;
             int itemIndex = -1;
-            //bStoped is switched to true only in the case of pressing Stop button
+            //bStopped is switched to true only in the case of pressing Stop button
             //But we will wait until Queue variable will be empty.
-            while (bStoped == false || qTags.Count > 0)
+            while (bStopped == false || qTags.Count > 0)
             {
                 if (qTags.Count > 0)
                 {
@@ -558,14 +558,14 @@ namespace RF900Demo
         }
 
         /// <summary>
-        /// Updates the elapsed label once per second until bStoped is set; a Set on
+        /// Updates the elapsed label once per second until bStopped is set; a Set on
         /// areExitElapsedTimeProc cuts the current wait short so it exits promptly.
         /// </summary>
         private void elapsedTimeProc(Object state)
         {
             frmMain mainForm = (frmMain)state;
             int i = 0;
-            while (bStoped == false)
+            while (bStopped == false)
             {
                 mainForm.ModifyElapsedTime(i.ToString() + " Secs");
                 // The label counts one-second waits, not wall time, so early wakeups from Set
@@ -615,11 +615,11 @@ namespace RF900Demo
 
         /// <summary>
         /// Both workers start before ReadEpc so no early callback is missed. If ReadEpc fails,
-        /// bStoped and both events release the workers so they end instead of blocking.
+        /// bStopped and both events release the workers so they end instead of blocking.
         /// </summary>
         private bool StartInventory()
         {
-            bStoped = false;
+            bStopped = false;
             // A fresh event is needed each run, because dequeProc closes and nulls the previous
             // one.
             areStartDeque = new AutoResetEvent(false);
@@ -627,7 +627,7 @@ namespace RF900Demo
             ThreadPool.QueueUserWorkItem(new WaitCallback(elapsedTimeProc), this);
             if (rfid880api.ReadEpc(false, RFID_READ_TYPE.RFID_READ_TYPE_FAST, null) != RFID_RESULT.RFID_RESULT_SUCCESS)
             {
-                bStoped = true;
+                bStopped = true;
                 if (areStartDeque != null)
                 {
                     areStartDeque.Set();
@@ -657,7 +657,7 @@ namespace RF900Demo
             {
                 rfid880api.Stop();
                 // Waking dequeProc here lets it exit when a run is stopped before any tag event;
-                // it still loops until bStoped is set by the callback.
+                // it still loops until bStopped is set by the callback.
                 lock (this)
                 {
                     if (areStartDeque != null)
