@@ -964,19 +964,19 @@ namespace RF900Demo
             if (e.Column == 0)
             {
                 Cursor.Current = Cursors.WaitCursor;
-                string[] strVits = new string[htTags.Count];
+                string[] strKeys = new string[htTags.Count];
                 int i = 0;
                 foreach (string key in htTags.Keys)
                 {
-                    strVits[i++] = key;
+                    strKeys[i++] = key;
                 }
-                Array.Sort(strVits);
+                Array.Sort(strKeys);
                 listView1.Items.Clear();
 
                 int keyCount = i;
                 for (i = 0; i < keyCount; i++)
                 {
-                    string key = strVits[i];
+                    string key = strKeys[i];
                     ListViewItem lvItem = new ListViewItem(key);
                     TagInfo ti = (TagInfo)htTags[key];
                     ti.index = i;
