@@ -314,14 +314,14 @@ namespace RF900Demo
             ScanKeys.Add(130);  // 130 : F19
 
             // This Code is for Handheld ISH-4000
-            ScanKeys.Add(Convert.ToInt32(239));  // left scan key
-            ScanKeys.Add(Convert.ToInt32(240));
+            ScanKeys.Add(239);  // left scan key
+            ScanKeys.Add(240);
 
             // This Code is for Handheld DI006
-            ScanKeys.Add(Convert.ToInt32(210));  // Left trigger key
-            ScanKeys.Add(Convert.ToInt32(211));
-            ScanKeys.Add(Convert.ToInt32(242));  // Right trigger key
-            ScanKeys.Add(Convert.ToInt32(243));
+            ScanKeys.Add(210);  // Left trigger key
+            ScanKeys.Add(211);
+            ScanKeys.Add(242);  // Right trigger key
+            ScanKeys.Add(243);
 
             // The reader's callback enqueues while dequeProc dequeues on a pool thread.
             qTags = Queue.Synchronized(new Queue());
@@ -686,7 +686,7 @@ namespace RF900Demo
             {
                 for (int i = 0; i < itemCount; i++)
                 {
-                    rstr = listView1.Items[i].SubItems[0].Text.ToString();
+                    rstr = listView1.Items[i].SubItems[0].Text;
                     if (rstr.Equals(EpcData))
                     {
                         itemIndex = i;
@@ -981,7 +981,7 @@ namespace RF900Demo
                     TagInfo ti = (TagInfo)htTags[key];
                     ti.index = i;
                     htTags[key] = ti;
-                    lvItem.SubItems.Add(Convert.ToString(ti.count.ToString()));
+                    lvItem.SubItems.Add(ti.count.ToString());
                     listView1.Items.Add(lvItem);
                 }
                 Cursor.Current = Cursors.Default;
