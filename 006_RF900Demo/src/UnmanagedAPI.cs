@@ -35,8 +35,7 @@ namespace RF900Demo
         {
             // The wave is played from memory and the call returns when it ends, so the array
             // stays alive while it plays.
-            int v = PlaySound(sound, IntPtr.Zero, SND_MEMORY | SND_SYNC);
-            return (v > 0);
+            return (PlaySound(sound, IntPtr.Zero, SND_MEMORY | SND_SYNC) > 0);
         }
     }
 }

@@ -339,8 +339,7 @@ namespace RF900Demo
 
             // A firmware string containing "mac" sets isDoTel, which later limits the LBT
             // channel-state menu.
-            string str = frmMain.rfid880api.FirmwareVersion;
-            if (str.IndexOf("mac") > -1)
+            if (frmMain.rfid880api.FirmwareVersion.IndexOf("mac") > -1)
             {
                 frmMain.isDoTel = true;
             }
