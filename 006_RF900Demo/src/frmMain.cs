@@ -1008,10 +1008,10 @@ namespace RF900Demo
                 int cnt = 1;
                 // Row numbers are zero-padded to the digit count of the total; with 120 rows, the
                 // first row is written as "001".
-                int i = listView1.Items.Count.ToString().Length;
+                int digits = listView1.Items.Count.ToString().Length;
                 foreach (System.Windows.Forms.ListViewItem lvItem in listView1.Items)
                 {
-                    sw.WriteLine(string.Format("{0}\t{1}", cnt.ToString().PadLeft(i, '0'), lvItem.SubItems[0].Text.Trim()));
+                    sw.WriteLine(string.Format("{0}\t{1}", cnt.ToString().PadLeft(digits, '0'), lvItem.SubItems[0].Text.Trim()));
                     cnt++;
                 }
                 sw.Close();
