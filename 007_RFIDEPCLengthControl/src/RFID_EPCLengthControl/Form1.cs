@@ -368,7 +368,7 @@ namespace RFID_EPCLengthControl
         {
             string epc = new string(new char[256 * 2]);
             string target = string.Empty;
-            string writeEPC = string.Empty;
+            string newPC = string.Empty;
             string pwd = string.Empty;
             RFIDMASKPARAMS param = new RFIDMASKPARAMS();
             int nWrite = 0;
@@ -392,7 +392,7 @@ namespace RFID_EPCLengthControl
             // The combo box holds bit counts in text, so this is the wanted length in bits.
             nWrite = Convert.ToInt32(cbxLength.SelectedItem.ToString());
 
-            if (!SetEpcLength(oldPC, nWrite, ref writeEPC))
+            if (!SetEpcLength(oldPC, nWrite, ref newPC))
             {
                 _Native.Utils.PlaySound("\\Windows\\Fail.wav");
                 MessageBox.Show("SetEpcLength failed!");
@@ -414,7 +414,7 @@ namespace RFID_EPCLengthControl
 
             rfid.OperationTime = OPERATING_SECONDS;
             // Writes one word at word offset 1 of the EPC bank, which replaces the PC word.
-            result = rfid.WriteMemBank(true, MEM_BANK.MEM_EPC, 1, writeEPC, false, pwd, ref param);
+            result = rfid.WriteMemBank(true, MEM_BANK.MEM_EPC, 1, newPC, false, pwd, ref param);
             if (result == RFID_RESULT.RFID_ERROR_SUCCESS)
             {
                 EnableControl(true);
@@ -432,7 +432,7 @@ namespace RFID_EPCLengthControl
                     tbxPassword.Text = pwd;
 
                     // Write EPC length
-                    result = rfid.WriteMemBank(true, MEM_BANK.MEM_EPC, 1, writeEPC, false, pwd, ref param);
+                    result = rfid.WriteMemBank(true, MEM_BANK.MEM_EPC, 1, newPC, false, pwd, ref param);
 
                     if (result == RFID_RESULT.RFID_ERROR_SUCCESS)
                     {
