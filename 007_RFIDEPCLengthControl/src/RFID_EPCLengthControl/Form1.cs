@@ -224,7 +224,7 @@ namespace RFID_EPCLengthControl
                 int index = listView1.SelectedIndices[0];
                 ListViewItem lvItem = listView1.Items[index];
                 string item = lvItem.Text;
-                string writedEPC = string.Empty;
+                string targetEPC = string.Empty;
 
                 // Rows of four characters or fewer hold only a PC word and give no EPC to target.
                 if (item.Length <= 4)
@@ -232,12 +232,12 @@ namespace RFID_EPCLengthControl
 
                 // The first four hex characters are the PC word, the rest is the EPC.
                 oldPC = item.Substring(0, 4);
-                writedEPC = item.Substring(4, item.Length - 4);
+                targetEPC = item.Substring(4, item.Length - 4);
 
-                if (writedEPC.Length > MAX_MASK_LENGTH)
-                    writedEPC = writedEPC.Substring(0, MAX_MASK_LENGTH);
+                if (targetEPC.Length > MAX_MASK_LENGTH)
+                    targetEPC = targetEPC.Substring(0, MAX_MASK_LENGTH);
 
-                tbxTarget.Text = writedEPC;
+                tbxTarget.Text = targetEPC;
             }
         }
 
