@@ -296,7 +296,7 @@ namespace RFID_EPCLengthControl
             string pc = String.Empty;
             string pwd = String.Empty;
             int nRead = 0;
-            string strTemp = String.Empty;
+            string itemPC = String.Empty;
 
             // Get item data in list view item
             if (listView1.SelectedIndices.Count > 0)
@@ -313,8 +313,8 @@ namespace RFID_EPCLengthControl
                 }
                 else
                 {
-                    strTemp = item.Substring(0, 4);
-                    nRead = GetEpcLength(strTemp);
+                    itemPC = item.Substring(0, 4);
+                    nRead = GetEpcLength(itemPC);
                     cbxLength.SelectedItem = nRead.ToString();
                     _Native.Utils.PlaySound("\\Windows\\Success.wav");
                 }
