@@ -366,7 +366,7 @@ namespace RFID_EPCLengthControl
 
         private void btnWrite_Click(object sender, EventArgs e)
         {
-            string epc = new string(new char[256 * 2]);
+            string buffer = new string(new char[256 * 2]);
             string target = string.Empty;
             string newPC = string.Empty;
             string pwd = string.Empty;
@@ -423,12 +423,12 @@ namespace RFID_EPCLengthControl
             else if (result == RFID_RESULT.RFID_ERROR_WRONG_PASSWORD)
             {
                 // Read access password in Tag
-                result = rfid.ReadMemBank(true, MEM_BANK.MEM_RESERVED, 2, 2, false, null, ref param, epc);
+                result = rfid.ReadMemBank(true, MEM_BANK.MEM_RESERVED, 2, 2, false, null, ref param, buffer);
                 if (result == RFID_RESULT.RFID_ERROR_SUCCESS)
                 {
                     // Two words read give eight hex characters, the access password, which is
                     // shown and used for the retry.
-                    pwd = epc.Substring(0, ((BYTES_PER_WORD * 2) * 2));
+                    pwd = buffer.Substring(0, ((BYTES_PER_WORD * 2) * 2));
                     tbxPassword.Text = pwd;
 
                     // Write EPC length
