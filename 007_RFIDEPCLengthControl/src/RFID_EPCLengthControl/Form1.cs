@@ -118,7 +118,6 @@ namespace RFID_EPCLengthControl
                     ListViewItem item = new ListViewItem(data);
                     item.SubItems.Add("1");                    
 
-                    int index = listView1.Items.Count;
                     listView1.Items.Add(item);
                     Tags.Add(data);                    
                 }
