@@ -48,7 +48,7 @@ namespace RF900Demo
 
         #region Fields
         public bool DoInventory = false;
-        bool bStoped;
+        bool bStopped;
         Queue qTags;
         Hashtable htTags;
         AutoResetEvent areStartDeque;
@@ -314,14 +314,14 @@ namespace RF900Demo
             ScanKeys.Add(130);  // 130 : F19
 
             // This Code is for Handheld ISH-4000
-            ScanKeys.Add(Convert.ToInt32(239));  // left scan key
-            ScanKeys.Add(Convert.ToInt32(240));
+            ScanKeys.Add(239);  // left scan key
+            ScanKeys.Add(240);
 
             // This Code is for Handheld DI006
-            ScanKeys.Add(Convert.ToInt32(210));  // Left trigger key
-            ScanKeys.Add(Convert.ToInt32(211));
-            ScanKeys.Add(Convert.ToInt32(242));  // Right trigger key
-            ScanKeys.Add(Convert.ToInt32(243));
+            ScanKeys.Add(210);  // Left trigger key
+            ScanKeys.Add(211);
+            ScanKeys.Add(242);  // Right trigger key
+            ScanKeys.Add(243);
 
             // The reader's callback enqueues while dequeProc dequeues on a pool thread.
             qTags = Queue.Synchronized(new Queue());
@@ -339,8 +339,7 @@ namespace RF900Demo
 
             // A firmware string containing "mac" sets isDoTel, which later limits the LBT
             // channel-state menu.
-            string str = frmMain.rfid880api.FirmwareVersion;
-            if (str.IndexOf("mac") > -1)
+            if (frmMain.rfid880api.FirmwareVersion.IndexOf("mac") > -1)
             {
                 frmMain.isDoTel = true;
             }
@@ -394,11 +393,11 @@ namespace RF900Demo
             else
             {
                 // A non-inventory callback whose text starts "Multi Read Stop" is the only place
-                // that sets bStoped while a read is running; dequeProc and elapsedTimeProc exit on
+                // that sets bStopped while a read is running; dequeProc and elapsedTimeProc exit on
                 // it.
                 if (myResult.StartsWith("Multi Read Stop"))
                 {
-                    bStoped = true;
+                    bStopped = true;
                 }
             }
             return;
@@ -488,9 +487,9 @@ namespace RF900Demo
 
             TagInfo tagInfo;
             int itemIndex = -1;
-            //bStoped is switched to true only in the case of pressing Stop button
+            //bStopped is switched to true only in the case of pressing Stop button
             //But we will wait until Queue variable will be empty.
-            while (bStoped == false || qTags.Count > 0)
+            while (bStopped == false || qTags.Count > 0)
             {
                 if (qTags.Count > 0)
                 {
@@ -558,14 +557,14 @@ namespace RF900Demo
         }
 
         /// <summary>
-        /// Updates the elapsed label once per second until bStoped is set; a Set on
+        /// Updates the elapsed label once per second until bStopped is set; a Set on
         /// areExitElapsedTimeProc cuts the current wait short so it exits promptly.
         /// </summary>
         private void elapsedTimeProc(Object state)
         {
             frmMain mainForm = (frmMain)state;
             int i = 0;
-            while (bStoped == false)
+            while (bStopped == false)
             {
                 mainForm.ModifyElapsedTime(i.ToString() + " Secs");
                 // The label counts one-second waits, not wall time, so early wakeups from Set
@@ -615,11 +614,11 @@ namespace RF900Demo
 
         /// <summary>
         /// Both workers start before ReadEpc so no early callback is missed. If ReadEpc fails,
-        /// bStoped and both events release the workers so they end instead of blocking.
+        /// bStopped and both events release the workers so they end instead of blocking.
         /// </summary>
         private bool StartInventory()
         {
-            bStoped = false;
+            bStopped = false;
             // A fresh event is needed each run, because dequeProc closes and nulls the previous
             // one.
             areStartDeque = new AutoResetEvent(false);
@@ -627,7 +626,7 @@ namespace RF900Demo
             ThreadPool.QueueUserWorkItem(new WaitCallback(elapsedTimeProc), this);
             if (rfid880api.ReadEpc(false, RFID_READ_TYPE.RFID_READ_TYPE_FAST, null) != RFID_RESULT.RFID_RESULT_SUCCESS)
             {
-                bStoped = true;
+                bStopped = true;
                 if (areStartDeque != null)
                 {
                     areStartDeque.Set();
@@ -657,7 +656,7 @@ namespace RF900Demo
             {
                 rfid880api.Stop();
                 // Waking dequeProc here lets it exit when a run is stopped before any tag event;
-                // it still loops until bStoped is set by the callback.
+                // it still loops until bStopped is set by the callback.
                 lock (this)
                 {
                     if (areStartDeque != null)
@@ -686,7 +685,7 @@ namespace RF900Demo
             {
                 for (int i = 0; i < itemCount; i++)
                 {
-                    rstr = listView1.Items[i].SubItems[0].Text.ToString();
+                    rstr = listView1.Items[i].SubItems[0].Text;
                     if (rstr.Equals(EpcData))
                     {
                         itemIndex = i;
@@ -964,24 +963,24 @@ namespace RF900Demo
             if (e.Column == 0)
             {
                 Cursor.Current = Cursors.WaitCursor;
-                string[] strVits = new string[htTags.Count];
+                string[] strKeys = new string[htTags.Count];
                 int i = 0;
                 foreach (string key in htTags.Keys)
                 {
-                    strVits[i++] = key;
+                    strKeys[i++] = key;
                 }
-                Array.Sort(strVits);
+                Array.Sort(strKeys);
                 listView1.Items.Clear();
 
                 int keyCount = i;
                 for (i = 0; i < keyCount; i++)
                 {
-                    string key = strVits[i];
+                    string key = strKeys[i];
                     ListViewItem lvItem = new ListViewItem(key);
                     TagInfo ti = (TagInfo)htTags[key];
                     ti.index = i;
                     htTags[key] = ti;
-                    lvItem.SubItems.Add(Convert.ToString(ti.count.ToString()));
+                    lvItem.SubItems.Add(ti.count.ToString());
                     listView1.Items.Add(lvItem);
                 }
                 Cursor.Current = Cursors.Default;
@@ -1009,10 +1008,10 @@ namespace RF900Demo
                 int cnt = 1;
                 // Row numbers are zero-padded to the digit count of the total; with 120 rows, the
                 // first row is written as "001".
-                int i = listView1.Items.Count.ToString().Length;
+                int digits = listView1.Items.Count.ToString().Length;
                 foreach (System.Windows.Forms.ListViewItem lvItem in listView1.Items)
                 {
-                    sw.WriteLine(string.Format("{0}\t{1}", cnt.ToString().PadLeft(i, '0'), lvItem.SubItems[0].Text.Trim()));
+                    sw.WriteLine(string.Format("{0}\t{1}", cnt.ToString().PadLeft(digits, '0'), lvItem.SubItems[0].Text.Trim()));
                     cnt++;
                 }
                 sw.Close();

@@ -118,7 +118,6 @@ namespace RFID_EPCLengthControl
                     ListViewItem item = new ListViewItem(data);
                     item.SubItems.Add("1");                    
 
-                    int index = listView1.Items.Count;
                     listView1.Items.Add(item);
                     Tags.Add(data);                    
                 }
@@ -224,7 +223,7 @@ namespace RFID_EPCLengthControl
                 int index = listView1.SelectedIndices[0];
                 ListViewItem lvItem = listView1.Items[index];
                 string item = lvItem.Text;
-                string writedEPC = string.Empty;
+                string targetEPC = string.Empty;
 
                 // Rows of four characters or fewer hold only a PC word and give no EPC to target.
                 if (item.Length <= 4)
@@ -232,12 +231,12 @@ namespace RFID_EPCLengthControl
 
                 // The first four hex characters are the PC word, the rest is the EPC.
                 oldPC = item.Substring(0, 4);
-                writedEPC = item.Substring(4, item.Length - 4);
+                targetEPC = item.Substring(4, item.Length - 4);
 
-                if (writedEPC.Length > MAX_MASK_LENGTH)
-                    writedEPC = writedEPC.Substring(0, MAX_MASK_LENGTH);
+                if (targetEPC.Length > MAX_MASK_LENGTH)
+                    targetEPC = targetEPC.Substring(0, MAX_MASK_LENGTH);
 
-                tbxTarget.Text = writedEPC;
+                tbxTarget.Text = targetEPC;
             }
         }
 
@@ -296,7 +295,7 @@ namespace RFID_EPCLengthControl
             string pc = String.Empty;
             string pwd = String.Empty;
             int nRead = 0;
-            string strTemp = String.Empty;
+            string itemPC = String.Empty;
 
             // Get item data in list view item
             if (listView1.SelectedIndices.Count > 0)
@@ -313,8 +312,8 @@ namespace RFID_EPCLengthControl
                 }
                 else
                 {
-                    strTemp = item.Substring(0, 4);
-                    nRead = GetEpcLength(strTemp);
+                    itemPC = item.Substring(0, 4);
+                    nRead = GetEpcLength(itemPC);
                     cbxLength.SelectedItem = nRead.ToString();
                     _Native.Utils.PlaySound("\\Windows\\Success.wav");
                 }
@@ -366,9 +365,9 @@ namespace RFID_EPCLengthControl
 
         private void btnWrite_Click(object sender, EventArgs e)
         {
-            string epc = new string(new char[256 * 2]);
+            string buffer = new string(new char[256 * 2]);
             string target = string.Empty;
-            string writeEPC = string.Empty;
+            string newPC = string.Empty;
             string pwd = string.Empty;
             RFIDMASKPARAMS param = new RFIDMASKPARAMS();
             int nWrite = 0;
@@ -392,7 +391,7 @@ namespace RFID_EPCLengthControl
             // The combo box holds bit counts in text, so this is the wanted length in bits.
             nWrite = Convert.ToInt32(cbxLength.SelectedItem.ToString());
 
-            if (!SetEpcLength(oldPC, nWrite, ref writeEPC))
+            if (!SetEpcLength(oldPC, nWrite, ref newPC))
             {
                 _Native.Utils.PlaySound("\\Windows\\Fail.wav");
                 MessageBox.Show("SetEpcLength failed!");
@@ -414,7 +413,7 @@ namespace RFID_EPCLengthControl
 
             rfid.OperationTime = OPERATING_SECONDS;
             // Writes one word at word offset 1 of the EPC bank, which replaces the PC word.
-            result = rfid.WriteMemBank(true, MEM_BANK.MEM_EPC, 1, writeEPC, false, pwd, ref param);
+            result = rfid.WriteMemBank(true, MEM_BANK.MEM_EPC, 1, newPC, false, pwd, ref param);
             if (result == RFID_RESULT.RFID_ERROR_SUCCESS)
             {
                 EnableControl(true);
@@ -423,16 +422,16 @@ namespace RFID_EPCLengthControl
             else if (result == RFID_RESULT.RFID_ERROR_WRONG_PASSWORD)
             {
                 // Read access password in Tag
-                result = rfid.ReadMemBank(true, MEM_BANK.MEM_RESERVED, 2, 2, false, null, ref param, epc);
+                result = rfid.ReadMemBank(true, MEM_BANK.MEM_RESERVED, 2, 2, false, null, ref param, buffer);
                 if (result == RFID_RESULT.RFID_ERROR_SUCCESS)
                 {
                     // Two words read give eight hex characters, the access password, which is
                     // shown and used for the retry.
-                    pwd = epc.Substring(0, ((BYTES_PER_WORD * 2) * 2));
+                    pwd = buffer.Substring(0, ((BYTES_PER_WORD * 2) * 2));
                     tbxPassword.Text = pwd;
 
                     // Write EPC length
-                    result = rfid.WriteMemBank(true, MEM_BANK.MEM_EPC, 1, writeEPC, false, pwd, ref param);
+                    result = rfid.WriteMemBank(true, MEM_BANK.MEM_EPC, 1, newPC, false, pwd, ref param);
 
                     if (result == RFID_RESULT.RFID_ERROR_SUCCESS)
                     {
