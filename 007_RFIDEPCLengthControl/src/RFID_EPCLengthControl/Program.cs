@@ -15,7 +15,7 @@ namespace RFID_EPCLengthControl
             {
                 // The title searched for must match the title constant set on Form1, or a second
                 // copy starts instead of the first coming forward.
-                IntPtr hWnd = Utils.FindWindow(Utils.NETCF_WND_CLASS_NAME, Form1.title);
+                IntPtr hWnd = Utils.FindWindow(Utils.NETCF_WND_CLASS_NAME, "EPC length control Example");
                 if (hWnd != IntPtr.Zero)
                 {
                     Utils.SetForegroundWindow(hWnd);
