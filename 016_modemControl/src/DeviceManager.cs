@@ -907,7 +907,7 @@ namespace modemControl
 		/// Rewrites an existing entry's phone number and the Hayes init command stored in its
 		/// device config. It returns false for an empty name or when the entry can't be read.
 		/// </summary>
-		private bool UpdateRasEntryName( string entryName, string APN, string phoneNumbrer )
+		private bool UpdateRasEntryName( string entryName, string APN, string phoneNumber )
 		{
 			bool ret = false;
 			RAS.RASENTRY rasEntry = new RAS.RASENTRY();
@@ -942,7 +942,7 @@ namespace modemControl
 				return ret;
 			}
 
-            rasEntry.szLocalPhoneNumber = phoneNumbrer;
+            rasEntry.szLocalPhoneNumber = phoneNumber;
 
             // Example: APN "abc" gives +CGDCONT=1,"IP","abc", which is 21 characters.
             command = string.Format("+CGDCONT=1,\"IP\",\"{0}\"", APN);
@@ -989,7 +989,7 @@ namespace modemControl
             string command = String.Empty;
 			RAS.RASError ret = RAS.RASError.ERROR_UNKNOWN;
 			RAS.RASENTRY rasEntry = new RAS.RASENTRY();
-			string phoneNumbrer = string.Empty;
+			string phoneNumber = string.Empty;
 
             string entryName = m_RasEntryName;
             HW_TYPE_MODEM modem = m_HWCFG.Modem;
@@ -998,34 +998,34 @@ namespace modemControl
 			{
                 case HW_TYPE_MODEM.MODEM_TYPE_LTE_SQN3330:
                     rasEntry.szDeviceName = "LTE NMEA Port";
-                    phoneNumbrer = "*98#";
+                    phoneNumber = "*98#";
                     break;
 
 				case HW_TYPE_MODEM.MODEM_TYPE_HSDPA_QUALCOM_LTE_QSC6340:
 				case HW_TYPE_MODEM.MODEM_TYPE_HSDPA_QUALCOM_GOBI:
 				case HW_TYPE_MODEM.MODEM_TYPE_HSDPA_QUALCOM_LTE_MDM9x25:
 					rasEntry.szDeviceName = "HSDPA-MDM";
-					phoneNumbrer = "*99#";
+					phoneNumber = "*99#";
 					break;
 
 				case HW_TYPE_MODEM.MODEM_TYPE_HYPERS_DPC:
 					rasEntry.szDeviceName = "Modem(COM8):";
-					phoneNumbrer = "019";
+					phoneNumber = "019";
 					break;
 
 				case HW_TYPE_MODEM.MODEM_TYPE_HSDPA_QUALCOM_LTE_SPYDER:
 					rasEntry.szDeviceName = "Modem(COM8):";
-					phoneNumbrer = "*99***1#";
+					phoneNumber = "*99***1#";
 					break;
 
 				case HW_TYPE_MODEM.MODEM_TYPE_EVDO:
 					rasEntry.szDeviceName = "ACM1.0 Modem,cdc";	// CDMA
-					phoneNumbrer = "#777";
+					phoneNumber = "#777";
 					break;
 
                 case HW_TYPE_MODEM.MODEM_TYPE_LTE_QUALCOM_MDM9x25:
                     rasEntry.szDeviceName = "LTE MODEM Port";
-                    phoneNumbrer = "*98#";
+                    phoneNumber = "*98#";
                     break;
 
 				default:
@@ -1036,7 +1036,7 @@ namespace modemControl
 			rasEntry.dwfOptions = ( 0x0008 | 0x0200 | 0x00400000 );
 			rasEntry.dwCountryCode = 82;
 			rasEntry.szAreaCode = "2";
-			rasEntry.szLocalPhoneNumber = phoneNumbrer;
+			rasEntry.szLocalPhoneNumber = phoneNumber;
 			rasEntry.dwfNetProtocols = 4;
 			rasEntry.dwFramingProtocol = 1;
 			rasEntry.szDeviceType = "modem";
