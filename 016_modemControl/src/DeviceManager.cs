@@ -787,23 +787,23 @@ namespace modemControl
 		/// </summary>
 		public void networkStatusThreadProc()
 		{
-			MODEM_NETWORK_REGISTRATION_STATUS prevRegistationStatus = MODEM_NETWORK_REGISTRATION_STATUS.REGISTRATION_UNKNOWN;
+			MODEM_NETWORK_REGISTRATION_STATUS registrationStatus = MODEM_NETWORK_REGISTRATION_STATUS.REGISTRATION_UNKNOWN;
             int interval = 0;
 
 			while ( m_isExitNetworkStatusThread != true )
 			{
 				if ( m_Modem.IsOpen() == true )
 				{
-					prevRegistationStatus = m_Modem.GetNetworkRegistrationStatus();
+					registrationStatus = m_Modem.GetNetworkRegistrationStatus();
 
-					if ( m_NetworkStatus != prevRegistationStatus )
+					if ( m_NetworkStatus != registrationStatus )
 					{
 						if ( NetworkStatusChangedEvent != null )
 						{
-							NetworkStatusChangedEvent( prevRegistationStatus );
+							NetworkStatusChangedEvent( registrationStatus );
 						}
 
-						m_NetworkStatus = prevRegistationStatus;
+						m_NetworkStatus = registrationStatus;
 					}
 				}
 				else
