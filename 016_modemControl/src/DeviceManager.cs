@@ -399,34 +399,34 @@ namespace modemControl
         {
             get
             {
-                string foo = "";
+                string userName = "";
 
                 switch (m_HWCFG.Modem)
                 {
                     case HW_TYPE_MODEM.MODEM_TYPE_HSDPA_HuaWei_EM820U:
                     case HW_TYPE_MODEM.MODEM_TYPE_LTE_SQN3330:
                     case HW_TYPE_MODEM.MODEM_TYPE_LTE_QUALCOM_MDM9x25:
-                        foo = "";
+                        userName = "";
                         break;
                     case HW_TYPE_MODEM.MODEM_TYPE_HYPERS_DPC:
-                        foo = "019";
+                        userName = "019";
                         break;
                     case HW_TYPE_MODEM.MODEM_TYPE_EVDO:
                         // Uses the first entry of a multi-string registry value and falls back to
                         // the fixed number when the value is missing or empty.
                         string[] phoneNumbers = Registry.GetValue(@"HKEY_CURRENT_USER\Software\DRADERIO", "PhoneNumber", null) as string[];
-                        foo = (phoneNumbers != null && phoneNumbers.Length > 0) ? phoneNumbers[0] : "01000000000";
+                        userName = (phoneNumbers != null && phoneNumbers.Length > 0) ? phoneNumbers[0] : "01000000000";
                         break;
                     case HW_TYPE_MODEM.MODEM_TYPE_HSDPA_QUALCOM_LTE_QSC6340:
                     case HW_TYPE_MODEM.MODEM_TYPE_HSDPA_QUALCOM_GOBI:
                     case HW_TYPE_MODEM.MODEM_TYPE_HSDPA_QUALCOM_LTE_MDM9x25:
                     case HW_TYPE_MODEM.MODEM_TYPE_HSDPA_QUALCOM_LTE_SPYDER:      //! for test
                     default:
-                        foo = "";
+                        userName = "";
                         break;
                 }
 
-                return foo;
+                return userName;
             }
         }
 
@@ -434,8 +434,8 @@ namespace modemControl
         {
             get
             {
-                string foo = "";
-                return foo;
+                string password = "";
+                return password;
             }
         }
 
