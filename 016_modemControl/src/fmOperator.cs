@@ -41,7 +41,7 @@ namespace modemControl
             public const string KEY_INTERNATIONAL = "International";
         }
 
-        public delegate void displayOpParmasHandler(OpParams opParams);
+        public delegate void displayOpParamsHandler(OpParams opParams);
 
         public fmOperator()
         {
@@ -133,7 +133,7 @@ namespace modemControl
             // before the controls change.
             if (this.InvokeRequired)
             {
-                displayOpParmasHandler handle = new displayOpParmasHandler(displayOpParams);
+                displayOpParamsHandler handle = new displayOpParamsHandler(displayOpParams);
                 this.BeginInvoke(handle, new object[] { opParams });
             }
             else
