@@ -557,13 +557,13 @@ namespace modemControl
 
 			// 12 polls of 250 ms give at most about 3 seconds for power-on before this returns
 			// false.
-			int number = 12;
+			int pollsLeft = 12;
             // Set_Event에 대기상태로 진입하게 되면 인터럽트 처리를 못하기 때문에
             // 슬립을 두어 최소한의 인터럽트가 발생될 수 있도록 한다.
-			while ( m_Modem.GetPowerStatus() != MODEM_POWER_STATUS.MODEM_POWER_ON && number > 0)
+			while ( m_Modem.GetPowerStatus() != MODEM_POWER_STATUS.MODEM_POWER_ON && pollsLeft > 0)
             {
 				System.Threading.Thread.Sleep(1000/4);
-				number--;
+				pollsLeft--;
 			}
 
             if (m_Modem.GetPowerStatus() != MODEM_POWER_STATUS.MODEM_POWER_ON)
