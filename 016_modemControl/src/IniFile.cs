@@ -45,9 +45,9 @@ namespace modemControl
                 foreach (string section in sectionNames)
                 {
                     writer.WriteLine("[" + section + "]");
-                    foreach (string[] key in sections[section])
+                    foreach (string[] entry in sections[section])
                     {
-                        writer.WriteLine(key[0] + "=" + key[1]);
+                        writer.WriteLine(entry[0] + "=" + entry[1]);
                     }
                 }
             }
