@@ -765,12 +765,12 @@ namespace modemControl
 
         public MODEM_SIM_PIN_AUTH_STATUS AuthStatus
 		{
-			get { return (MODEM_SIM_PIN_AUTH_STATUS)m_Modem.SimQueryAuthStatus(); }
+			get { return m_Modem.SimQueryAuthStatus(); }
 		}
 
 		public MODEM_POWER_STATUS PowerStatus
 		{
-			get { return (MODEM_POWER_STATUS)m_Modem.GetPowerStatus(); }
+			get { return m_Modem.GetPowerStatus(); }
 		}
 
         public MODEM_NETWORK_REGISTRATION_STATUS NetworkStatus
@@ -953,7 +953,7 @@ namespace modemControl
 			// makes Convert.ToByte throw.
 			int index = 22; // Hayes commmand 위치
 			for ( int i = index; i < config.Length; i++ )
-				config[i] = (byte)0;
+				config[i] = 0;
 
 			// An empty APN leaves the command area all zero, removing any previous command. A null
 			// APN throws here.
