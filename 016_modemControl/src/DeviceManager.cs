@@ -1038,7 +1038,7 @@ namespace modemControl
 			rasEntry.szAreaCode = "2";
 			rasEntry.szLocalPhoneNumber = phoneNumber;
 			rasEntry.dwfNetProtocols = 4;
-			rasEntry.dwFramingProtocol = 1;
+			rasEntry.dwFramingProtocol = (uint)RAS.RASFRAMINGPROTOCOL.RASFP_Ppp;
 			rasEntry.szDeviceType = "modem";
 
 			byte[] configData = new byte[SIZE_OF_DEVCONFIG];	// 684

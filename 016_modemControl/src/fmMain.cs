@@ -646,10 +646,9 @@ namespace modemControl
 					break;
 				}
 				int elapsed = Environment.TickCount - startTick;
-				// Dialing gives up after 15000 ms of elapsed ticks; this matches RAS_TIME_OUT but
-				// repeats the number, so change both together. HangUp is called from this worker
-				// thread, not the UI thread.
-				if (elapsed > 15000)
+				// Dialing gives up after RAS_TIME_OUT ms of elapsed ticks. HangUp is called from this
+				// worker thread, not the UI thread.
+				if (elapsed > fmMain.RAS_TIME_OUT)
 				{
 					this.devManager.HangUp();
 					break;
