@@ -434,8 +434,7 @@ namespace modemControl
         {
             get
             {
-                string password = "";
-                return password;
+                return "";
             }
         }
 
@@ -992,9 +991,8 @@ namespace modemControl
 			string phoneNumber = string.Empty;
 
             string entryName = m_RasEntryName;
-            HW_TYPE_MODEM modem = m_HWCFG.Modem;
 
-			switch ( modem )
+			switch ( m_HWCFG.Modem )
 			{
                 case HW_TYPE_MODEM.MODEM_TYPE_LTE_SQN3330:
                     rasEntry.szDeviceName = "LTE NMEA Port";

@@ -293,8 +293,7 @@ namespace modemControl
         {
             string country = tbxCountry.Text.Trim();
             fmList f = new fmList(opInfos.getCountries(), country);
-            DialogResult result = f.ShowDialog();
-            if (result == DialogResult.OK)
+            if (f.ShowDialog() == DialogResult.OK)
             {
                 string selectedCountry = f.SelectedItem;
                 // Fields are cleared before the new values are filled in, so a country with no
@@ -312,8 +311,7 @@ namespace modemControl
                     List<OpParams> opsParams = opInfos.getOperatorParms(selectedCountry, selectedOperator);
                     if (opsParams.Count > 0)
                     {
-                        OpParams selectedOpParams = opsParams[0];
-                        displayOpParams(selectedOpParams);
+                        displayOpParams(opsParams[0]);
                     }
                 }
             }
@@ -329,8 +327,7 @@ namespace modemControl
             }
             string selectedOperator = tbxOperator.Text.Trim();
             fmList f = new fmList(country, opInfos.getOperators(country), selectedOperator);
-            DialogResult result = f.ShowDialog();
-            if (result == DialogResult.OK)
+            if (f.ShowDialog() == DialogResult.OK)
             {
                 string op = f.SelectedItem;
                 // Only the APN and the fields after it are cleared. The country is kept.
@@ -339,8 +336,7 @@ namespace modemControl
                 List<OpParams> opsParams = opInfos.getOperatorParms(country, op);
                 if (opsParams.Count > 0)
                 {
-                    OpParams selectedOpParams = opsParams[0];
-                    displayOpParams(selectedOpParams);
+                    displayOpParams(opsParams[0]);
                 }
             }
         }
@@ -363,8 +359,7 @@ namespace modemControl
 
             opParamsList = opInfos.getOperatorParms(country, Operator);
             fmList f = new fmList(country, Operator, opParamsList);
-            DialogResult result = f.ShowDialog();
-            if (result == DialogResult.OK)
+            if (f.ShowDialog() == DialogResult.OK)
             {
                 clearItems("APN");
                 tbxAPN.Text = f.SelectedItem;
@@ -427,8 +422,6 @@ namespace modemControl
             bool isNewOpParams = opInfos.updateOperatorParms(opParams);
             if (isNewOpParams == true)
             {
-                int reqId = Environment.TickCount;
-
                 opInfos.SaveXml();
             }
 
