@@ -399,34 +399,34 @@ namespace modemControl
         {
             get
             {
-                string foo = "";
+                string userName = "";
 
                 switch (m_HWCFG.Modem)
                 {
                     case HW_TYPE_MODEM.MODEM_TYPE_HSDPA_HuaWei_EM820U:
                     case HW_TYPE_MODEM.MODEM_TYPE_LTE_SQN3330:
                     case HW_TYPE_MODEM.MODEM_TYPE_LTE_QUALCOM_MDM9x25:
-                        foo = "";
+                        userName = "";
                         break;
                     case HW_TYPE_MODEM.MODEM_TYPE_HYPERS_DPC:
-                        foo = "019";
+                        userName = "019";
                         break;
                     case HW_TYPE_MODEM.MODEM_TYPE_EVDO:
                         // Uses the first entry of a multi-string registry value and falls back to
                         // the fixed number when the value is missing or empty.
                         string[] phoneNumbers = Registry.GetValue(@"HKEY_CURRENT_USER\Software\DRADERIO", "PhoneNumber", null) as string[];
-                        foo = (phoneNumbers != null && phoneNumbers.Length > 0) ? phoneNumbers[0] : "01000000000";
+                        userName = (phoneNumbers != null && phoneNumbers.Length > 0) ? phoneNumbers[0] : "01000000000";
                         break;
                     case HW_TYPE_MODEM.MODEM_TYPE_HSDPA_QUALCOM_LTE_QSC6340:
                     case HW_TYPE_MODEM.MODEM_TYPE_HSDPA_QUALCOM_GOBI:
                     case HW_TYPE_MODEM.MODEM_TYPE_HSDPA_QUALCOM_LTE_MDM9x25:
                     case HW_TYPE_MODEM.MODEM_TYPE_HSDPA_QUALCOM_LTE_SPYDER:      //! for test
                     default:
-                        foo = "";
+                        userName = "";
                         break;
                 }
 
-                return foo;
+                return userName;
             }
         }
 
@@ -434,8 +434,7 @@ namespace modemControl
         {
             get
             {
-                string foo = "";
-                return foo;
+                return "";
             }
         }
 
@@ -557,13 +556,13 @@ namespace modemControl
 
 			// 12 polls of 250 ms give at most about 3 seconds for power-on before this returns
 			// false.
-			int number = 12;
+			int pollsLeft = 12;
             // Set_Event에 대기상태로 진입하게 되면 인터럽트 처리를 못하기 때문에
             // 슬립을 두어 최소한의 인터럽트가 발생될 수 있도록 한다.
-			while ( m_Modem.GetPowerStatus() != MODEM_POWER_STATUS.MODEM_POWER_ON && number > 0)
+			while ( m_Modem.GetPowerStatus() != MODEM_POWER_STATUS.MODEM_POWER_ON && pollsLeft > 0)
             {
 				System.Threading.Thread.Sleep(1000/4);
-				number--;
+				pollsLeft--;
 			}
 
             if (m_Modem.GetPowerStatus() != MODEM_POWER_STATUS.MODEM_POWER_ON)
@@ -765,12 +764,12 @@ namespace modemControl
 
         public MODEM_SIM_PIN_AUTH_STATUS AuthStatus
 		{
-			get { return (MODEM_SIM_PIN_AUTH_STATUS)m_Modem.SimQueryAuthStatus(); }
+			get { return m_Modem.SimQueryAuthStatus(); }
 		}
 
 		public MODEM_POWER_STATUS PowerStatus
 		{
-			get { return (MODEM_POWER_STATUS)m_Modem.GetPowerStatus(); }
+			get { return m_Modem.GetPowerStatus(); }
 		}
 
         public MODEM_NETWORK_REGISTRATION_STATUS NetworkStatus
@@ -787,23 +786,23 @@ namespace modemControl
 		/// </summary>
 		public void networkStatusThreadProc()
 		{
-			MODEM_NETWORK_REGISTRATION_STATUS prevRegistationStatus = MODEM_NETWORK_REGISTRATION_STATUS.REGISTRATION_UNKNOWN;
+			MODEM_NETWORK_REGISTRATION_STATUS registrationStatus = MODEM_NETWORK_REGISTRATION_STATUS.REGISTRATION_UNKNOWN;
             int interval = 0;
 
 			while ( m_isExitNetworkStatusThread != true )
 			{
 				if ( m_Modem.IsOpen() == true )
 				{
-					prevRegistationStatus = m_Modem.GetNetworkRegistrationStatus();
+					registrationStatus = m_Modem.GetNetworkRegistrationStatus();
 
-					if ( m_NetworkStatus != prevRegistationStatus )
+					if ( m_NetworkStatus != registrationStatus )
 					{
 						if ( NetworkStatusChangedEvent != null )
 						{
-							NetworkStatusChangedEvent( prevRegistationStatus );
+							NetworkStatusChangedEvent( registrationStatus );
 						}
 
-						m_NetworkStatus = prevRegistationStatus;
+						m_NetworkStatus = registrationStatus;
 					}
 				}
 				else
@@ -907,7 +906,7 @@ namespace modemControl
 		/// Rewrites an existing entry's phone number and the Hayes init command stored in its
 		/// device config. It returns false for an empty name or when the entry can't be read.
 		/// </summary>
-		private bool UpdateRasEntryName( string entryName, string APN, string phoneNumbrer )
+		private bool UpdateRasEntryName( string entryName, string APN, string phoneNumber )
 		{
 			bool ret = false;
 			RAS.RASENTRY rasEntry = new RAS.RASENTRY();
@@ -942,7 +941,7 @@ namespace modemControl
 				return ret;
 			}
 
-            rasEntry.szLocalPhoneNumber = phoneNumbrer;
+            rasEntry.szLocalPhoneNumber = phoneNumber;
 
             // Example: APN "abc" gives +CGDCONT=1,"IP","abc", which is 21 characters.
             command = string.Format("+CGDCONT=1,\"IP\",\"{0}\"", APN);
@@ -953,7 +952,7 @@ namespace modemControl
 			// makes Convert.ToByte throw.
 			int index = 22; // Hayes commmand 위치
 			for ( int i = index; i < config.Length; i++ )
-				config[i] = (byte)0;
+				config[i] = 0;
 
 			// An empty APN leaves the command area all zero, removing any previous command. A null
 			// APN throws here.
@@ -989,43 +988,42 @@ namespace modemControl
             string command = String.Empty;
 			RAS.RASError ret = RAS.RASError.ERROR_UNKNOWN;
 			RAS.RASENTRY rasEntry = new RAS.RASENTRY();
-			string phoneNumbrer = string.Empty;
+			string phoneNumber = string.Empty;
 
             string entryName = m_RasEntryName;
-            HW_TYPE_MODEM modem = m_HWCFG.Modem;
 
-			switch ( modem )
+			switch ( m_HWCFG.Modem )
 			{
                 case HW_TYPE_MODEM.MODEM_TYPE_LTE_SQN3330:
                     rasEntry.szDeviceName = "LTE NMEA Port";
-                    phoneNumbrer = "*98#";
+                    phoneNumber = "*98#";
                     break;
 
 				case HW_TYPE_MODEM.MODEM_TYPE_HSDPA_QUALCOM_LTE_QSC6340:
 				case HW_TYPE_MODEM.MODEM_TYPE_HSDPA_QUALCOM_GOBI:
 				case HW_TYPE_MODEM.MODEM_TYPE_HSDPA_QUALCOM_LTE_MDM9x25:
 					rasEntry.szDeviceName = "HSDPA-MDM";
-					phoneNumbrer = "*99#";
+					phoneNumber = "*99#";
 					break;
 
 				case HW_TYPE_MODEM.MODEM_TYPE_HYPERS_DPC:
 					rasEntry.szDeviceName = "Modem(COM8):";
-					phoneNumbrer = "019";
+					phoneNumber = "019";
 					break;
 
 				case HW_TYPE_MODEM.MODEM_TYPE_HSDPA_QUALCOM_LTE_SPYDER:
 					rasEntry.szDeviceName = "Modem(COM8):";
-					phoneNumbrer = "*99***1#";
+					phoneNumber = "*99***1#";
 					break;
 
 				case HW_TYPE_MODEM.MODEM_TYPE_EVDO:
 					rasEntry.szDeviceName = "ACM1.0 Modem,cdc";	// CDMA
-					phoneNumbrer = "#777";
+					phoneNumber = "#777";
 					break;
 
                 case HW_TYPE_MODEM.MODEM_TYPE_LTE_QUALCOM_MDM9x25:
                     rasEntry.szDeviceName = "LTE MODEM Port";
-                    phoneNumbrer = "*98#";
+                    phoneNumber = "*98#";
                     break;
 
 				default:
@@ -1036,9 +1034,9 @@ namespace modemControl
 			rasEntry.dwfOptions = ( 0x0008 | 0x0200 | 0x00400000 );
 			rasEntry.dwCountryCode = 82;
 			rasEntry.szAreaCode = "2";
-			rasEntry.szLocalPhoneNumber = phoneNumbrer;
+			rasEntry.szLocalPhoneNumber = phoneNumber;
 			rasEntry.dwfNetProtocols = 4;
-			rasEntry.dwFramingProtocol = 1;
+			rasEntry.dwFramingProtocol = (uint)RAS.RASFRAMINGPROTOCOL.RASFP_Ppp;
 			rasEntry.szDeviceType = "modem";
 
 			byte[] configData = new byte[SIZE_OF_DEVCONFIG];	// 684
